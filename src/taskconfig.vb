@@ -1,0 +1,240 @@
+''' <summary>
+''' Dialog for naming a scheduled task and choosing a weekly or monthly schedule. The result is
+''' reported through options.DialogResult, not this form's own DialogResult.
+''' </summary>
+Public Class taskconfig
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        ' The options form reads the outcome from its own DialogResult, so it is set there before
+        ' closing.
+        options.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.Close()
+    End Sub
+
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        Dim i As Integer
+        Dim c As String
+        Dim tempstr As String
+        Dim charlen As Integer
+        Dim str As String
+
+        If TextBox1.Text = "" Then
+            MsgBox("No Scheduled Task Name entered.", MsgBoxStyle.Exclamation, "Error...")
+            TextBox1.Focus()
+            Exit Sub
+        End If
+
+        If editing = False Then
+            ' Skipped when editing, so an edited task can keep its existing name. Names added
+            ' below are lower-cased first, so the comparison is against the lower-cased text.
+            If LCase(options.ListBox1.Items.Contains(LCase(TextBox1.Text))) Then
+                MsgBox("Task Name in use, enter another name.", MsgBoxStyle.Exclamation, "Error...")
+                TextBox1.Focus()
+                Exit Sub
+            End If
+        End If
+
+        ' The name is stored in lower case so that later duplicate checks match whatever case the
+        ' user typed.
+        TextBox1.Text = LCase(TextBox1.Text)
+
+        str = Trim(TextBox1.Text)
+        charlen = Len(str)
+        ' TextBox1.MaxLength is also 60.
+        If charlen > 60 Then
+            MessageBox.Show("Task Name is too long, input another.", "Invalid task name...", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            TextBox1.Focus()
+            Exit Sub
+        End If
+
+        ' Each pass takes the first character and drops it from str, so after pass i str holds the
+        ' last charlen - i characters. For "ab", pass 1 gives c = "a" and str = "b". Only the
+        ' trimmed copy is scanned; TextBox1.Text itself keeps any surrounding spaces.
+        For i = 1 To charlen
+            c = Microsoft.VisualBasic.Left(str, 1)
+            str = Microsoft.VisualBasic.Right(str, charlen - i)
+            If c = "\" Or c = "/" Or c = "&" Or c = "*" Or c = "^" Or c = "$" Or c = "£" Or c = "?" Or c = ">" Or c = "<" Or _
+            c = "|" Or c = ":" Or c = Chr(34) Or c = "'" Or c = "%" Or c = "," Or c = "." Then
+                MessageBox.Show("Task name contains the invalid character [ " + c + " ] input another task name.", "Invalid task name...", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                TextBox1.Focus()
+                Exit Sub
+            End If
+        Next
+
+        ' The name is added before the schedule checks below, so a later Exit Sub leaves it in the
+        ' list.
+        If Not options.ListBox1.Items.Contains(TextBox1.Text) Then
+            options.ListBox1.Items.Add(TextBox1.Text)
+            options.ListBox1.SelectedItem = TextBox1.Text
+        End If
+
+        If GroupBox_weekly.Visible Then
+            If Not CheckBox_mon.Checked Then
+                If Not CheckBox_tue.Checked Then
+                    If Not CheckBox_wed.Checked Then
+                        If Not CheckBox_thu.Checked Then
+                            If Not CheckBox_fri.Checked Then
+                                If Not CheckBox_sat.Checked Then
+                                    If Not CheckBox_sun.Checked Then
+                                        MsgBox("Select day(s) for weekly schedule.", MsgBoxStyle.Information, "Day(s) not selected...")
+                                        Exit Sub
+                                    End If
+                                End If
+                            End If
+                        End If
+                    End If
+                End If
+            End If
+
+            ' Weekday bitmask: Sunday = 1, Monday = 2 and so on up to Saturday = 64. Monday plus
+            ' Friday gives 2 + 32 = 34.
+            dayoweek = 0
+            If CheckBox_mon.Checked = True Then
+                dayoweek = dayoweek + 2
+            End If
+
+            If CheckBox_tue.Checked = True Then
+                dayoweek = dayoweek + 4
+            End If
+
+            If CheckBox_wed.Checked = True Then
+                dayoweek = dayoweek + 8
+            End If
+
+            If CheckBox_thu.Checked = True Then
+                dayoweek = dayoweek + 16
+            End If
+
+            If CheckBox_fri.Checked = True Then
+                dayoweek = dayoweek + 32
+            End If
+
+            If CheckBox_sat.Checked = True Then
+                dayoweek = dayoweek + 64
+            End If
+
+            If CheckBox_sun.Checked = True Then
+                dayoweek = dayoweek + 1
+            End If
+
+            ' everyweek has no default item, so its text stays empty until one is picked.
+            If everyweek.Text = "" Or everyweek.Text Is Nothing Then
+                MsgBox("Select the weekly frequency for the task.", MsgBoxStyle.Exclamation, "Error...")
+                everyweek.Focus()
+                Exit Sub
+            End If
+        End If
+
+        ' The months form keeps its check boxes between ShowDialog calls, so earlier choices still
+        ' count here.
+        If GroupBox_monthly.Visible Then
+            If Not months.CheckBox_jan.Checked Then
+                If Not months.CheckBox_feb.Checked Then
+                    If Not months.CheckBox_mar.Checked Then
+                        If Not months.CheckBox_apr.Checked Then
+                            If Not months.CheckBox_may.Checked Then
+                                If Not months.CheckBox_jun.Checked Then
+                                    If Not months.CheckBox_jul.Checked Then
+                                        If Not months.CheckBox_aug.Checked Then
+                                            If Not months.CheckBox_sep.Checked Then
+                                                If Not months.CheckBox_oct.Checked Then
+                                                    If Not months.CheckBox_nov.Checked Then
+                                                        If Not months.CheckBox_dec.Checked Then
+                                                            MsgBox("Select month(s) for monthly schedule.", MsgBoxStyle.Information, "No Months selected...")
+                                                            Exit Sub
+                                                        End If
+                                                    End If
+                                                End If
+                                            End If
+                                        End If
+                                    End If
+                                End If
+                            End If
+                        End If
+                    End If
+                End If
+            End If
+
+            ' dayoweek is reused as a month bitmask: January = 1 up to December = 2048. January
+            ' plus July gives 1 + 64 = 65.
+            dayoweek = 0
+            If months.CheckBox_jan.Checked = True Then
+                dayoweek = dayoweek + 1
+            End If
+
+            If months.CheckBox_feb.Checked = True Then
+                dayoweek = dayoweek + 2
+            End If
+
+            If months.CheckBox_mar.Checked = True Then
+                dayoweek = dayoweek + 4
+            End If
+
+            If months.CheckBox_apr.Checked = True Then
+                dayoweek = dayoweek + 8
+            End If
+
+            If months.CheckBox_may.Checked = True Then
+                dayoweek = dayoweek + 16
+            End If
+
+            If months.CheckBox_jun.Checked = True Then
+                dayoweek = dayoweek + 32
+            End If
+
+            If months.CheckBox_jul.Checked = True Then
+                dayoweek = dayoweek + 64
+            End If
+
+            If months.CheckBox_aug.Checked = True Then
+                dayoweek = dayoweek + 128
+            End If
+
+            If months.CheckBox_sep.Checked = True Then
+                dayoweek = dayoweek + 256
+            End If
+
+            If months.CheckBox_oct.Checked = True Then
+                dayoweek = dayoweek + 512
+            End If
+
+            If months.CheckBox_nov.Checked = True Then
+                dayoweek = dayoweek + 1024
+            End If
+
+            If months.CheckBox_dec.Checked = True Then
+                dayoweek = dayoweek + 2048
+            End If
+        End If
+
+        options.DialogResult = Windows.Forms.DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub taskconfig_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Places the monthly group over the weekly one, so only the group left visible by
+        ' ComboBox2 is seen.
+        GroupBox_monthly.Location = New Point(9, 95)
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        months.ShowDialog()
+    End Sub
+
+    Private Sub ComboBox2_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedValueChanged
+
+    End Sub
+
+    Private Sub ComboBox2_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectionChangeCommitted
+        ' Both groups start visible from the designer. While both are visible, Button1_Click runs
+        ' both blocks, and the month mask overwrites dayoweek.
+        If ComboBox2.SelectedItem = "Weekly" Then
+            GroupBox_weekly.Visible = True
+            GroupBox_monthly.Visible = False
+        End If
+
+        If ComboBox2.SelectedItem = "Monthly" Then
+            GroupBox_weekly.Visible = False
+            GroupBox_monthly.Visible = True
+        End If
+    End Sub
+End Class
