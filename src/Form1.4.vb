@@ -2,6 +2,9 @@ Imports System.IO
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
+    Public Last_Robo_File_Display_Type As String
+    Public progcnt, removecount As Integer
+
     Private Sub DisplayOutput(ByVal sendingProcess As Object, ByVal output As System.Diagnostics.DataReceivedEventArgs)
         Dim Line As String
         Dim FileError2 As String

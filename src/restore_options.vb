@@ -1,0 +1,36 @@
+''' <summary>
+''' Restore choices, read by build_robo: whether newer files at the target are kept, and whether
+''' the items go back to their original places or into another folder. The result is reported
+''' through Form1.DialogResult, the way taskconfig reports to options.
+''' </summary>
+Public Class restore_options
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        If RadioButton2.Checked Then
+            If TextBox1.Text = "" Or Not My.Computer.FileSystem.DirectoryExists(TextBox1.Text) Then
+                MsgBox("Select an existing folder to restore to.", MsgBoxStyle.Exclamation, "Error...")
+                Exit Sub
+            End If
+            ' build_robo copies every selected item into destination.
+            destination = TextBox1.Text
+        End If
+        alternativeRestorePath = RadioButton2.Checked
+        restore_only_older_files = CheckBox1.Checked
+        Form1.DialogResult = Windows.Forms.DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        Form1.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.Close()
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        Dim dlg As New FolderBrowserDialog
+        dlg.Description = "Select the folder to restore to."
+        dlg.SelectedPath = TextBox1.Text
+        If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            TextBox1.Text = dlg.SelectedPath
+            RadioButton2.Checked = True
+        End If
+    End Sub
+End Class
