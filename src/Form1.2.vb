@@ -206,11 +206,11 @@ Partial Public Class Form1
                 Next
                 Dim di As New IO.DirectoryInfo(dir)
                 If (di.Attributes And FileAttributes.ReparsePoint) <> 0 Then
-                    Ndir = TNode.Nodes.Add(dir.Substring(dir.LastIndexOf("\"c) + 1), dir.Substring(dir.LastIndexOf("\"c) + 1), 10, 10)
+                    Ndir = TNode.Nodes.Add(IO.Path.GetFileName(dir), IO.Path.GetFileName(dir), 10, 10)
                     Ndir.Tag = dir
                     Ndir.Checked = True
                 Else
-                    Ndir = TNode.Nodes.Add(dir.Substring(dir.LastIndexOf("\"c) + 1), dir.Substring(dir.LastIndexOf("\"c) + 1), 0, 1)
+                    Ndir = TNode.Nodes.Add(IO.Path.GetFileName(dir), IO.Path.GetFileName(dir), 0, 1)
                     Ndir.Tag = dir
                     Ndir.Nodes.Add("Loading...")
                     Ndir.Checked = True
@@ -222,7 +222,7 @@ dontadd:
                 For Each existingFileNode As TreeNode In TNode.Nodes
                     If existingFileNode.Tag = filee Then GoTo dontadd2
                 Next
-                NFile = TNode.Nodes.Add(filee.Substring(filee.LastIndexOf("\"c) + 1), filee.Substring(filee.LastIndexOf("\"c) + 1), 2, 2)
+                NFile = TNode.Nodes.Add(IO.Path.GetFileName(filee), IO.Path.GetFileName(filee), 2, 2)
                 NFile.Tag = filee
                 NFile.Checked = False
 dontadd2:
@@ -263,13 +263,13 @@ dontadd2:
                 Next
                 Dim di2 As New IO.DirectoryInfo(dir)
                 If (di2.Attributes And FileAttributes.ReparsePoint) <> 0 Then
-                    Ndir = TNode.Nodes.Add(dir.Substring(dir.LastIndexOf("\"c) + 1), dir.Substring(dir.LastIndexOf("\"c) + 1), 10, 10)
+                    Ndir = TNode.Nodes.Add(IO.Path.GetFileName(dir), IO.Path.GetFileName(dir), 10, 10)
                     Ndir.Tag = dir
                     Ndir.Checked = True
                 Else
                     ' The placeholder child gives the node an expand button without reading its
                     ' contents yet. Reparse points get none, so they can never be expanded.
-                    Ndir = TNode.Nodes.Add(dir.Substring(dir.LastIndexOf("\"c) + 1), dir.Substring(dir.LastIndexOf("\"c) + 1), 0, 1)
+                    Ndir = TNode.Nodes.Add(IO.Path.GetFileName(dir), IO.Path.GetFileName(dir), 0, 1)
                     Ndir.Tag = dir
                     Ndir.Nodes.Add("Loading...")
                     Ndir.Checked = True
@@ -281,7 +281,7 @@ dontadd:
                 For Each existingFileNode As TreeNode In TNode.Nodes
                     If existingFileNode.Tag = filee Then GoTo dontadd2
                 Next
-                NFile = TNode.Nodes.Add(filee.Substring(filee.LastIndexOf("\"c) + 1), filee.Substring(filee.LastIndexOf("\"c) + 1), 2, 2)
+                NFile = TNode.Nodes.Add(IO.Path.GetFileName(filee), IO.Path.GetFileName(filee), 2, 2)
                 NFile.Tag = filee
                 NFile.Checked = False
 dontadd2:

@@ -273,14 +273,13 @@ Partial Public Class Form1
 
     Private Sub DoRoboCopy(ByVal robocommand As String)
 
-        ' The command is passed as one FileName, so embedded line breaks are removed.
+        ' Embedded line breaks are removed, so the command is one line.
         robocommand = Replace(robocommand, vbCrLf, "")
         robocommand = Replace(robocommand, vbCr, "")
         robocommand = Replace(robocommand, vbLf, "")
 
-
-        ' This makes sure the command ends with a double quote.
-        If Strings.Right(robocommand, 1) <> """" Then robocommand = robocommand & """"
+        ' The quoted first part of the command is the program to start; the rest is its arguments.
+        Dim program As String = robocommand.Substring(1, robocommand.IndexOf(""""c, 1) - 1)
 
         Proc = New Process
         AddHandler Proc.OutputDataReceived, AddressOf DisplayOutput
@@ -289,7 +288,8 @@ Partial Public Class Form1
         Proc.StartInfo.UseShellExecute = False
         Proc.StartInfo.RedirectStandardInput = True
         Proc.StartInfo.RedirectStandardOutput = True
-        Proc.StartInfo.FileName = robocommand
+        Proc.StartInfo.FileName = program
+        Proc.StartInfo.Arguments = robocommand.Substring(program.Length + 2)
 
         Proc.Start()
         ' Set before BeginOutputReadLine so every output line reaches DisplayOutput on TextBox2's

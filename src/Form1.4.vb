@@ -434,11 +434,13 @@ label1:
             progcnt = progcnt + 1
             Application.DoEvents()
             Try
-                If My.Computer.FileSystem.DirectoryExists(tmpNode.FullPath) = True Then
+                ' Under a "/" root the FullPath starts "/\", which Mono reads as a UNC path, so the
+                ' checks use "/" there.
+                If My.Computer.FileSystem.DirectoryExists(Replace(tmpNode.FullPath, "/\", "/")) = True Then
                     If tmpNode.Level = 0 Then
                         CheckRootFolders(tmpNode, tmpNode.Text)
                     End If
-                    badnode = New System.IO.DirectoryInfo(tmpNode.FullPath)
+                    badnode = New System.IO.DirectoryInfo(Replace(tmpNode.FullPath, "/\", "/"))
                     ' Reparse-point folders are marked with image 10, checked and collapsed, and
                     ' the walk does not descend into them. Their children are cleared in the
                     ' second pass.
@@ -461,7 +463,7 @@ label1:
                         End If
                     End If
                 Else
-                    If My.Computer.FileSystem.FileExists(tmpNode.FullPath) = True Then
+                    If My.Computer.FileSystem.FileExists(Replace(tmpNode.FullPath, "/\", "/")) = True Then
                         'it's a file, do nothing
                     Else
                         ' Placeholder nodes have "Loading..." in their path and are never removed
@@ -507,7 +509,7 @@ nextone1:
                     ' Nodes with image 2, 6 or 7 are checked as files. A missing one is removed
                     ' and counted the same way as a missing drive.
                     If tmpNode2.ImageIndex = 2 Or tmpNode2.ImageIndex = 6 Or tmpNode2.ImageIndex = 7 Then
-                        If My.Computer.FileSystem.FileExists(tmpNode2.FullPath) = False Then
+                        If My.Computer.FileSystem.FileExists(Replace(tmpNode2.FullPath, "/\", "/")) = False Then
                             removecount = removecount + 1
                             'file name doesn't exist?
                             textstring2 = tmpNode2.FullPath.Replace("\\", "\")
