@@ -3,9 +3,9 @@
 ''' would take for a scheduled job.
 ''' </summary>
 Module Program
-    Function Main(ByVal args As String()) As Integer
+    Function Main() As Integer
         Dim tests As Reflection.Assembly = GetType(Program).Assembly
         Dim runner As String = tests.GetCustomAttributes(GetType(Reflection.AssemblyMetadataAttribute), False).Cast(Of Reflection.AssemblyMetadataAttribute)().First(Function(a) a.Key = "XunitConsole").Value
-        Return AppDomain.CurrentDomain.ExecuteAssembly(runner, {tests.Location}.Concat(args).Concat({"-noshadow"}).ToArray())
+        Return AppDomain.CurrentDomain.ExecuteAssembly(runner, {tests.Location, "-noshadow"})
     End Function
 End Module
