@@ -437,7 +437,6 @@ continue1:
                 ' Each XML comment in the job file holds a destination path. Every one is added to
                 ' the list if new, and the last one read becomes the current destination.
                 If xmlReader.NodeType = XmlNodeType.Comment Then
-                    If Not scheduledJobName = "" Then destination = xmlReader.Value
                     For Each destination In ComboBox1.Items
                         ' Duplicates are compared case-insensitively, so paths differing only in
                         ' case are stored once.
@@ -454,6 +453,8 @@ continue1:
                     My.Settings.Save()
 cont:
                     ComboBox1.Text = xmlReader.Value
+                    ' Set after the loop, which uses destination as its variable.
+                    If Not scheduledJobName = "" Then destination = xmlReader.Value
                 End If
             End While
 
