@@ -102,6 +102,53 @@ Module Harness
         dialog.BeginInvoke(reply, dialog)
     End Sub
 
+    ''' <summary>
+    ''' An answer that presses the dialog's button with that text.
+    ''' </summary>
+    Public Function Click(ByVal buttonText As String) As Action(Of Form)
+        Return Sub(dialog) Find(Of Button)(dialog).First(Function(b) b.Text = buttonText).PerformClick()
+    End Function
+
+    ''' <summary>
+    ''' An answer that types the file's path into a file dialog and opens it.
+    ''' </summary>
+    Public Function ChooseFile(ByVal fileName As String) As Action(Of Form)
+        Return Sub(dialog)
+                   Find(Of ComboBox)(dialog).First(Function(c) c.GetType() Is GetType(ComboBox) And c.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
+                   Click("Open")(dialog)
+               End Sub
+    End Function
+
+    Public Function Find(Of T As Control)(ByVal parent As Control) As List(Of T)
+        Find = parent.Controls.OfType(Of T)().ToList()
+        For Each child As Control In parent.Controls
+            Find.AddRange(Find(Of T)(child))
+        Next
+    End Function
+
+    Public Sub Write(ByVal fileName As String, ByVal text As String)
+        Directory.CreateDirectory(Path.GetDirectoryName(fileName))
+        File.WriteAllText(fileName, text)
+    End Sub
+
+    ''' <summary>
+    ''' An answer to the Save Job dialog.
+    ''' </summary>
+    Public Function SaveAs(ByVal jobname As String) As Action(Of Form)
+        Return Sub(dialog)
+                   DirectCast(dialog, Global.BFS.SaveJobDialog).TextBox1.Text = jobname
+                   DirectCast(dialog, Global.BFS.SaveJobDialog).Button1.PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>
+    ''' Presses Backup and waits for the report's last line.
+    ''' </summary>
+    Public Sub Backup(ByVal form As Global.BFS.Form1)
+        form.ToolStripButton2.PerformClick()
+        Assert.True(WaitFor(Function() form.TextBox2.Text.Contains("Backup Finished") Or form.TextBox2.Text.Contains("Backup Aborted")))
+    End Sub
+
     Public Sub Pump(ByVal seconds As Double)
         Dim until As Date = Date.Now.AddSeconds(seconds)
         Do While Date.Now < until
