@@ -92,6 +92,8 @@ Module Harness
     End Sub
 
     Private Sub AnswerDialog(ByVal sender As Object, ByVal e As EventArgs)
+        ' A default instance shown again is a new dialog.
+        Handled.RemoveWhere(Function(f) Not f.Visible)
         Dim dialog As Form = Application.OpenForms.Cast(Of Form)().ToList().LastOrDefault(Function(f) f.Modal And f.Visible And Not Handled.Contains(f))
         If dialog Is Nothing Then Exit Sub
         Handled.Add(dialog)

@@ -1,0 +1,78 @@
+Public Class RestoreTests
+
+    ''' <summary>
+    ''' Backs up the source folder to the target and shows that backup in the tree, as Browse
+    ''' Backup does, with the source's copy included.
+    ''' </summary>
+    Private Function BrowseBackup(ByVal source As String, ByVal target As String) As Global.BFS.Form1
+        BrowseBackup = Start()
+        BrowseBackup.ComboBox1.Text = target
+        Mark(BrowseBackup, Reveal(BrowseBackup, source))
+        Answer(SaveAs("test-restore"))
+        Backup(BrowseBackup)
+        BrowseBackup.ToolStripButton11.PerformClick()
+        Mark(BrowseBackup, Reveal(BrowseBackup, "_Drive (BFS)" & source))
+    End Function
+
+    Private Sub Restore(ByVal form As Global.BFS.Form1)
+        form.ToolStripButton9.PerformClick()
+        Assert.True(WaitFor(Function() form.TextBox2.Text.Contains("Restore Finished")))
+    End Sub
+
+    <Fact>
+    Public Sub Restore_puts_items_back_keeping_newer_files_or_copies_them_into_another_folder()
+        Run(Sub()
+                Dim source As String = NewFolder(), other As String = NewFolder()
+                Write(source & "/a.txt", "a")
+                Write(source & "/sub/b.txt", "b")
+                Dim form As Global.BFS.Form1 = BrowseBackup(source, NewFolder())
+                Assert.Equal("Restore...", Dialogs.Last())
+                File.Delete(source & "/a.txt")
+                File.WriteAllText(source & "/sub/b.txt", "newer")
+                File.SetLastWriteTime(source & "/sub/b.txt", Date.Now.AddMinutes(1))
+
+                Answer(Click("OK"))
+                Restore(form)
+                Assert.Equal("a", File.ReadAllText(source & "/a.txt"))
+                Assert.Equal("newer", File.ReadAllText(source & "/sub/b.txt"))
+                Assert.Contains("New File", form.TextBox2.Text)
+
+                Answer(Sub(dialog)
+                           Dim options As Global.BFS.restore_options = dialog
+                           options.CheckBox1.Checked = False
+                           options.RadioButton2.Checked = True
+                           options.TextBox1.Text = other
+                           options.Button1.PerformClick()
+                       End Sub)
+                Restore(form)
+                Assert.Equal("a", File.ReadAllText(other & "/a.txt"))
+                Assert.Equal("b", File.ReadAllText(other & "/sub/b.txt"))
+                Assert.True(form.ToolStripButton9.Enabled And Not form.ToolStripButton2.Enabled)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Restore_options_refuse_a_folder_that_does_not_exist_and_cancel_leaves_the_restore_ready()
+        Run(Sub()
+                Dim source As String = NewFolder()
+                Write(source & "/a.txt", "a")
+                Dim form As Global.BFS.Form1 = BrowseBackup(source, NewFolder())
+                File.Delete(source & "/a.txt")
+                Dim stayed As Boolean
+                Answer(Sub(dialog)
+                           Dim options As Global.BFS.restore_options = dialog
+                           options.RadioButton2.Checked = True
+                           options.TextBox1.Text = source & "/missing"
+                           options.Button1.PerformClick()
+                           stayed = options.Visible
+                           options.Button2.PerformClick()
+                       End Sub)
+                form.ToolStripButton9.PerformClick()
+                Assert.True(stayed)
+                Assert.Equal("Error...", Dialogs.Last())
+                Assert.False(File.Exists(source & "/a.txt"))
+                Assert.True(form.ToolStripButton9.Enabled And form.ToolStripButton11.Enabled And Not form.ToolStripButton6.Enabled)
+                Assert.Equal(DialogResult.None, form.DialogResult)
+            End Sub)
+    End Sub
+End Class
