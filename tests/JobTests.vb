@@ -256,4 +256,25 @@ Public Class JobTests
                 Assert.True(form.IsDisposed)
             End Sub)
     End Sub
+    <Fact>
+    Public Sub The_save_dialog_refuses_names_that_cannot_be_files_and_cancel_saves_nothing()
+        Run(Sub()
+                Dim form As Global.BFS.Form1 = Start()
+                Dim refused As New List(Of Boolean)
+                Answer(Sub(dialog)
+                           Dim save As Global.BFS.SaveJobDialog = dialog
+                           For Each jobname As String In {"", "a/b"}
+                               save.TextBox1.Text = jobname
+                               save.Button1.PerformClick()
+                               refused.Add(save.Visible)
+                           Next
+                           save.Button2.PerformClick()
+                       End Sub)
+                form.ToolStripButton5.PerformClick()
+                Assert.Equal({True, True}, refused)
+                Assert.Equal({"Save Backup Job", "Invalid job name...", "Invalid job name..."}, Dialogs)
+                Assert.Equal(DialogResult.Cancel, form.DialogResult)
+                Assert.Equal("", Global.BFS.Module1.backupjobname)
+            End Sub)
+    End Sub
 End Class
