@@ -304,6 +304,8 @@ Partial Class Form1
         'TextBox2
         '
         Me.TextBox2.BackColor = System.Drawing.Color.White
+        'Mono gives a TextBox a ContextMenu of its own, which would hide reportContextMenuStrip.
+        Me.TextBox2.ContextMenu = Nothing
         Me.TextBox2.ContextMenuStrip = Me.reportContextMenuStrip
         Me.TextBox2.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TextBox2.Font = New System.Drawing.Font("Courier New", 8.25!)
@@ -417,7 +419,7 @@ Partial Class Form1
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(900, 600)
+        Me.ClientSize = New System.Drawing.Size(1000, 600)
         Me.Controls.Add(Me.TableLayoutPanel1)
         Me.Controls.Add(Me.ToolStrip1)
         Me.Name = "Form1"
