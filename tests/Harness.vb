@@ -11,6 +11,7 @@ Module Harness
     Private ReadOnly Work As New BlockingCollection(Of Action)
     Private ReadOnly Answers As New Queue(Of Action(Of Form))
     Private ReadOnly Handled As New HashSet(Of Form)
+    Private ReadOnly Folders As New List(Of String)
     ''' <summary>
     ''' The captions of the dialogs that opened, in turn.
     ''' </summary>
@@ -65,6 +66,13 @@ Module Harness
                      Forms.options = Nothing
                      Forms.restore_options = Nothing
                      timer.Dispose()
+                     For Each folder As String In Folders
+                         Directory.Delete(folder, True)
+                     Next
+                     For Each job As String In Directory.GetFiles(ProgramFolder, "test-*.buj")
+                         File.Delete(job)
+                     Next
+                     Folders.Clear()
                      Answers.Clear()
                      Handled.Clear()
                      done.Set()
@@ -185,6 +193,7 @@ Module Harness
     Public Function NewFolder() As String
         NewFolder = Path.Combine(Path.GetTempPath(), "bfs-test-" & Guid.NewGuid().ToString("N").Substring(0, 8))
         Directory.CreateDirectory(NewFolder)
+        Folders.Add(NewFolder)
     End Function
 
     ''' <summary>
