@@ -91,6 +91,15 @@ Module Harness
     End Function
 
     ''' <summary>
+    ''' The main window with the source folder included and the target as the destination.
+    ''' </summary>
+    Public Function StartIncluding(ByVal source As String, ByVal target As String) As Global.BFS.Form1
+        StartIncluding = Start()
+        StartIncluding.ComboBox1.Text = target
+        Mark(StartIncluding, Reveal(StartIncluding, source))
+    End Function
+
+    ''' <summary>
     ''' The answers are given in turn to the dialogs that open; a dialog past them is closed with Yes.
     ''' </summary>
     Public Sub Answer(ByVal ParamArray answersInTurn As Action(Of Form)())

@@ -8,9 +8,7 @@ Public Class JobTests
                 Write(source & "/sub/b.txt", "b")
                 Write(source & "/skip/c.txt", "c")
                 Write(source & "/d.txt", "d")
-                Dim form As Global.BFS.Form1 = Start()
-                form.ComboBox1.Text = target
-                Mark(form, Reveal(form, source))
+                Dim form As Global.BFS.Form1 = StartIncluding(source, target)
                 Mark(form, Reveal(form, source & "/skip"), 2)
                 Mark(form, Reveal(form, source & "/d.txt"), 2)
                 Answer(SaveAs("test-backup"))
@@ -89,9 +87,7 @@ Public Class JobTests
                 Dim source As String = NewFolder(), target As String = NewFolder()
                 Write(source & "/a.txt", "a")
                 Write(source & "/b.txt", "b")
-                Dim form As Global.BFS.Form1 = Start()
-                form.ComboBox1.Text = target
-                Mark(form, Reveal(form, source))
+                Dim form As Global.BFS.Form1 = StartIncluding(source, target)
                 Answer(SaveAs("test-mirror"))
                 form.ToolStripButton4.PerformClick()
                 Backup(form)
@@ -122,9 +118,7 @@ Public Class JobTests
                 Dim source As String = NewFolder(), target As String = NewFolder()
                 Write(source & "/a.txt", "a")
                 Process.Start("ln", "-s " & source & "/missing " & source & "/dangling").WaitForExit()
-                Dim form As Global.BFS.Form1 = Start()
-                form.ComboBox1.Text = target
-                Mark(form, Reveal(form, source))
+                Dim form As Global.BFS.Form1 = StartIncluding(source, target)
                 Answer(SaveAs("test-skipped"))
                 Backup(form)
                 Assert.Contains("File not found - Skipped", form.TextBox2.Text)
@@ -142,9 +136,7 @@ Public Class JobTests
                 Write(source & "/b/x.txt", "x")
                 Write(source & "/d/d.txt", "d")
                 Write(source & "/e.txt", "e")
-                Dim form As Global.BFS.Form1 = Start()
-                form.ComboBox1.Text = target
-                Mark(form, Reveal(form, source))
+                Dim form As Global.BFS.Form1 = StartIncluding(source, target)
                 Mark(form, Reveal(form, source & "/b"), 2)
                 Mark(form, Reveal(form, source & "/b/c"))
                 Mark(form, Reveal(form, source & "/d"), 2)
@@ -158,28 +150,27 @@ Public Class JobTests
             End Sub)
     End Sub
     ''' <summary>
-    ''' Starts a backup whose copy waits on a named pipe, and runs the action a moment later.
+    ''' Starts a backup whose copy waits on a named pipe, and acts on the window a moment later.
     ''' </summary>
-    Private Sub DuringBackup(ByVal form As Global.BFS.Form1, ByVal action As Action)
+    Private Function DuringBackup(ByVal action As Action(Of Global.BFS.Form1)) As Global.BFS.Form1
         Dim source As String = NewFolder()
         Process.Start("mkfifo", source & "/pipe").WaitForExit()
-        form.ComboBox1.Text = NewFolder()
-        Mark(form, Reveal(form, source))
+        Dim form As Global.BFS.Form1 = StartIncluding(source, NewFolder())
         Answer(SaveAs("test-running"))
         Dim timer As New System.Windows.Forms.Timer With {.Interval = 1500}
         AddHandler timer.Tick, Sub()
                                    timer.Stop()
-                                   action()
+                                   action(form)
                                End Sub
         timer.Start()
         form.ToolStripButton2.PerformClick()
-    End Sub
+        Return form
+    End Function
 
     <Fact>
     Public Sub Cancel_stops_a_running_backup()
         Run(Sub()
-                Dim form As Global.BFS.Form1 = Start()
-                DuringBackup(form, Sub() form.ToolStripButton6.PerformClick())
+                Dim form As Global.BFS.Form1 = DuringBackup(Sub(f) f.ToolStripButton6.PerformClick())
                 Assert.True(WaitFor(Function() form.TextBox2.Text.Contains("Backup Aborted")))
                 Assert.Equal("Confim cancel...", Dialogs.Last())
                 Assert.True(form.ToolStripButton2.Enabled And Not form.ToolStripButton6.Enabled)
@@ -189,12 +180,11 @@ Public Class JobTests
     <Fact>
     Public Sub Closing_the_window_ends_a_running_copy()
         Run(Sub()
-                Dim form As Global.BFS.Form1 = Start()
                 Dim copy As Process = Nothing
-                DuringBackup(form, Sub()
-                                       copy = Process.GetProcessById(form.Proc.Id)
-                                       form.Close()
-                                   End Sub)
+                DuringBackup(Sub(f)
+                                 copy = Process.GetProcessById(f.Proc.Id)
+                                 f.Close()
+                             End Sub)
                 Assert.True(copy.WaitForExit(5000))
             End Sub)
     End Sub
@@ -204,9 +194,7 @@ Public Class JobTests
         Run(Sub()
                 Dim source As String = NewFolder(), target As String = NewFolder()
                 Write(source & "/a.txt", "a")
-                Dim form As Global.BFS.Form1 = Start()
-                form.ComboBox1.Text = target
-                Mark(form, Reveal(form, source))
+                Dim form As Global.BFS.Form1 = StartIncluding(source, target)
                 Answer(SaveAs("test-scheduled"))
                 form.ToolStripButton5.PerformClick()
                 File.Delete(ProgramFolder & "/lastbackuplog.txt")
@@ -232,9 +220,7 @@ Public Class JobTests
                 Global.BFS.My.MySettings.Default.destinations = New Specialized.StringCollection From {"/tmp"}
                 Global.BFS.My.MySettings.Default.SchedAutoClose = True
                 Global.BFS.My.MySettings.Default.Save()
-                Dim form As Global.BFS.Form1 = Start()
-                form.ComboBox1.Text = target
-                Mark(form, Reveal(form, source))
+                Dim form As Global.BFS.Form1 = StartIncluding(source, target)
                 Answer(SaveAs("test-own-destination"))
                 form.ToolStripButton5.PerformClick()
                 form.Close()

@@ -5,9 +5,7 @@ Public Class RestoreTests
     ''' Backup does, with the source's copy included.
     ''' </summary>
     Private Function BrowseBackup(ByVal source As String, ByVal target As String) As Global.BFS.Form1
-        BrowseBackup = Start()
-        BrowseBackup.ComboBox1.Text = target
-        Mark(BrowseBackup, Reveal(BrowseBackup, source))
+        BrowseBackup = StartIncluding(source, target)
         Answer(SaveAs("test-restore"))
         Backup(BrowseBackup)
         BrowseBackup.ToolStripButton11.PerformClick()
