@@ -157,7 +157,7 @@ Public Class JobTests
         Process.Start("mkfifo", source & "/pipe").WaitForExit()
         Dim form As Global.BFS.Form1 = StartIncluding(source, NewFolder())
         Answer(SaveAs("test-running"))
-        Dim timer As New System.Windows.Forms.Timer With {.Interval = 1500}
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 3000}
         AddHandler timer.Tick, Sub()
                                    timer.Stop()
                                    action(form)
