@@ -17,6 +17,19 @@ Partial Class Form1
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
+    Public Sub New()
+        InitializeComponent()
+        ' The images' art is missing: plain 16x16 placeholders stand in, in the order that
+        ' TreeView1_NodeMouseClick lists; included items are green and excluded ones red.
+        For Each placeholder As System.Drawing.Color In New System.Drawing.Color() {System.Drawing.Color.Goldenrod, System.Drawing.Color.Gold, System.Drawing.Color.LightSteelBlue, System.Drawing.Color.SlateGray, System.Drawing.Color.Green, System.Drawing.Color.Red, System.Drawing.Color.LimeGreen, System.Drawing.Color.IndianRed, System.Drawing.Color.DarkGreen, System.Drawing.Color.DarkRed, System.Drawing.Color.Silver}
+            Dim image As New System.Drawing.Bitmap(16, 16)
+            System.Drawing.Graphics.FromImage(image).Clear(placeholder)
+            Me.ImageList1.Images.Add(image)
+        Next
+        Me.PictureBox1.Image = Me.ImageList1.Images(4)
+        Me.PictureBox2.Image = Me.ImageList1.Images(5)
+    End Sub
+
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
@@ -290,16 +303,10 @@ Partial Class Form1
         Me.TreeView1.SelectedImageIndex = 1
         Me.TreeView1.TabIndex = 0
         '
-        'ImageList1: plain 16x16 placeholders, in the order TreeView1_NodeMouseClick lists them;
-        'included items are green and excluded ones red.
+        'ImageList1
         '
         Me.ImageList1.ColorDepth = System.Windows.Forms.ColorDepth.Depth32Bit
         Me.ImageList1.ImageSize = New System.Drawing.Size(16, 16)
-        For Each placeholder As System.Drawing.Color In New System.Drawing.Color() {System.Drawing.Color.Goldenrod, System.Drawing.Color.Gold, System.Drawing.Color.LightSteelBlue, System.Drawing.Color.SlateGray, System.Drawing.Color.Green, System.Drawing.Color.Red, System.Drawing.Color.LimeGreen, System.Drawing.Color.IndianRed, System.Drawing.Color.DarkGreen, System.Drawing.Color.DarkRed, System.Drawing.Color.Silver}
-            Dim image As New System.Drawing.Bitmap(16, 16)
-            System.Drawing.Graphics.FromImage(image).Clear(placeholder)
-            Me.ImageList1.Images.Add(image)
-        Next
         '
         'TextBox2
         '
@@ -374,7 +381,6 @@ Partial Class Form1
         '
         'PictureBox1
         '
-        Me.PictureBox1.Image = Me.ImageList1.Images(4)
         Me.PictureBox1.Location = New System.Drawing.Point(4, 3)
         Me.PictureBox1.Name = "PictureBox1"
         Me.PictureBox1.Size = New System.Drawing.Size(16, 16)
@@ -388,7 +394,6 @@ Partial Class Form1
         '
         'PictureBox2
         '
-        Me.PictureBox2.Image = Me.ImageList1.Images(5)
         Me.PictureBox2.Location = New System.Drawing.Point(86, 3)
         Me.PictureBox2.Name = "PictureBox2"
         Me.PictureBox2.Size = New System.Drawing.Size(16, 16)
