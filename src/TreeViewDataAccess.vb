@@ -46,12 +46,13 @@ Public Class TreeViewDataAccess
                 ' A closing quote straight after a backslash would be read as a quote, so a drive
                 ' root such as C:\ is written C:\\.
                 If path.EndsWith("\") Then path = path & "\"
-                Dim command As String = vbCrLf & Chr(34) & My.Application.Info.DirectoryPath & "\zot.exe" & Chr(34) & " " & Chr(34) & path & Chr(34) & " " & Chr(34) & BackupFolder(folder) & Chr(34) & " " & filter & " /NJH /NJS /NDL /DST /NP /R:0 /W:0 /XJ"
+                Dim target As String = BackupFolder(folder)
+                Dim command As String = vbCrLf & Chr(34) & My.Application.Info.DirectoryPath & "\zot.exe" & Chr(34) & " " & Chr(34) & path & Chr(34) & " " & Chr(34) & target & Chr(34) & " " & filter & " /NJH /NJS /NDL /DST /NP /R:0 /W:0 /XJ"
                 If simulate Then command = command & " /L"
                 ' Copying a drive's root gives the folder the root's hidden and system attributes,
                 ' which FixHidden takes off after the backup.
                 If n.ImageIndex = 8 Then
-                    hiddenArray(hiddenArrayCnt) = BackupFolder(n)
+                    hiddenArray(hiddenArrayCnt) = target
                     hiddenArrayCnt = hiddenArrayCnt + 1
                 End If
                 RoboArray(robocnt) = command
