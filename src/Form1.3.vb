@@ -245,7 +245,7 @@ Partial Public Class Form1
             End If
 
             ' Commands run one at a time. DoEvents keeps output display and cancel_threads updates
-            ' flowing while waiting for each to exit.
+            ' flowing while waiting for each to exit and, unless cancelled, for its output to end.
             For i = 0 To roboCommands.Length - 1
                 If cancel_threads Then Exit For
 
@@ -253,7 +253,7 @@ Partial Public Class Form1
 
 
                 Do
-                    If Proc.HasExited = False Then Application.DoEvents() Else Exit Do
+                    If Proc.HasExited = False Or Not (output_ended Or cancel_threads) Then Application.DoEvents() Else Exit Do
                 Loop
 
                 ' DoRoboCopy makes a new Proc and SW for every command, so each pair is released
@@ -291,6 +291,7 @@ Partial Public Class Form1
         Proc.StartInfo.FileName = program
         Proc.StartInfo.Arguments = robocommand.Substring(program.Length + 2)
 
+        output_ended = False
         Proc.Start()
         ' Set before BeginOutputReadLine so every output line reaches DisplayOutput on TextBox2's
         ' thread.

@@ -4,6 +4,8 @@ Partial Public Class Form1
 
     Public Last_Robo_File_Display_Type As String
     Public progcnt, removecount As Integer
+    ' True once DisplayOutput has had the end of the running copy's output.
+    Private output_ended As Boolean
 
     Private Sub DisplayOutput(ByVal sendingProcess As Object, ByVal output As System.Diagnostics.DataReceivedEventArgs)
         Dim Line As String
@@ -16,6 +18,7 @@ Partial Public Class Form1
         Dim FileError67 As String
         Dim FileError1450 As String
         Line = output.Data
+        If output.Data Is Nothing Then output_ended = True
         ' output.Data is Nothing when the stream closes. This check ends the call for that case
         ' and for blank lines.
         If Line = "" Or Line = Nothing Then

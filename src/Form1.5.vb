@@ -549,8 +549,9 @@ Partial Public Class Form1
                     DoRoboCopy(roboargs(i))
 
                     ' Commands run one at a time. DoEvents keeps the form responsive so
-                    ' cancel_threads can change while waiting.
-                    Do While Proc.HasExited = False
+                    ' cancel_threads can change while waiting for the command to exit and, unless
+                    ' cancelled, for its output to end.
+                    Do While Proc.HasExited = False Or Not (output_ended Or cancel_threads)
                         Application.DoEvents()
                     Loop
 

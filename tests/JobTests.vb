@@ -8,6 +8,10 @@ Public Class JobTests
                 Write(source & "/sub/b.txt", "b")
                 Write(source & "/skip/c.txt", "c")
                 Write(source & "/d.txt", "d")
+                ' Enough files that a report which loses the last lines of a copy shows it.
+                For i As Integer = 1 To 15
+                    Write(source & "/many/" & i & ".txt", i)
+                Next
                 Dim form As Global.BFS.Form1 = StartIncluding(source, target)
                 Mark(form, Reveal(form, source & "/skip"), 2)
                 Mark(form, Reveal(form, source & "/d.txt"), 2)
@@ -19,7 +23,11 @@ Public Class JobTests
                 Assert.False(Directory.Exists(copy & "/skip"))
                 Assert.False(File.Exists(copy & "/d.txt"))
                 Assert.Contains("Backup Finished", form.TextBox2.Text)
-                Assert.Contains("New Files: " & vbTab & vbTab & vbTab & "2", form.TextBox2.Text)
+                For i As Integer = 1 To 15
+                    Assert.True(File.Exists(copy & "/many/" & i & ".txt"))
+                    Assert.Contains("/many/" & i & ".txt" & vbCrLf, form.TextBox2.Text)
+                Next
+                Assert.Contains("New Files: " & vbTab & vbTab & vbTab & "17", form.TextBox2.Text)
                 Assert.Equal(form.TextBox2.Text, File.ReadAllText(ProgramFolder & "/lastbackuplog.txt"))
                 Assert.True(form.ToolStripButton2.Enabled)
             End Sub)

@@ -23,6 +23,9 @@ Public Class RestoreTests
                 Dim source As String = NewFolder(), other As String = NewFolder()
                 Write(source & "/a.txt", "a")
                 Write(source & "/sub/b.txt", "b")
+                For i As Integer = 1 To 15
+                    Write(source & "/many/" & i & ".txt", i)
+                Next
                 Dim form As Global.BFS.Form1 = BrowseBackup(source, NewFolder())
                 Assert.Equal("Restore...", Dialogs.Last())
                 File.Delete(source & "/a.txt")
@@ -45,6 +48,10 @@ Public Class RestoreTests
                 Restore(form)
                 Assert.Equal("a", File.ReadAllText(other & "/a.txt"))
                 Assert.Equal("b", File.ReadAllText(other & "/sub/b.txt"))
+                For i As Integer = 1 To 15
+                    Assert.Contains("/many/" & i & ".txt" & vbCrLf, form.TextBox2.Text)
+                Next
+                Assert.Contains("New Files: " & vbTab & vbTab & vbTab & "17", form.TextBox2.Text)
                 Assert.True(form.ToolStripButton9.Enabled And Not form.ToolStripButton2.Enabled)
             End Sub)
     End Sub
