@@ -118,6 +118,11 @@ Public Class TreeViewDataAccess
             Dim xmlDoc As New XmlDocument
             xmlDoc.XmlResolver = Nothing
             xmlDoc.Load(fileName)
+            ' The job's destination is in place before validation, which may save the job again.
+            Dim form As Form1 = treeView.FindForm()
+            For Each comment As XmlNode In xmlDoc.SelectNodes("//comment()")
+                form.ComboBox1.Text = comment.Value
+            Next
             LoadNodes(treeView.Nodes, xmlDoc.DocumentElement)
         Catch ex As Exception
             treeView.Nodes.Clear()

@@ -63,15 +63,21 @@ Public Class JobTests
     <Fact>
     Public Sub Opening_a_job_removes_and_reports_what_is_gone_and_refuses_a_damaged_file()
         Run(Sub()
-                Dim source As String = NewFolder()
+                Dim source As String = NewFolder(), target As String = NewFolder()
                 Write(source & "/a.txt", "a")
                 Write(source & "/b.txt", "b")
                 Dim form As Global.BFS.Form1 = Start()
+                form.ComboBox1.Text = target
                 Mark(form, Reveal(form, source & "/a.txt"))
                 Mark(form, Reveal(form, source & "/b.txt"))
                 Answer(SaveAs("test-validate"))
                 form.ToolStripButton5.PerformClick()
                 File.Delete(source & "/b.txt")
+                form.Close()
+                Forms.Form1 = Nothing
+                Global.BFS.My.MySettings.Default.destinations = New Specialized.StringCollection From {"/tmp"}
+                Global.BFS.My.MySettings.Default.Save()
+                form = Start()
 
                 Answer(ChooseFile(ProgramFolder & "/test-validate.buj"))
                 form.ToolStripButton1.PerformClick()
@@ -80,6 +86,9 @@ Public Class JobTests
                 Assert.DoesNotContain(form.TreeView1.Nodes.Find("b.txt", True), Function(n) n.Tag = source & "/b.txt")
                 Assert.Contains(source & "/a.txt", File.ReadAllText(ProgramFolder & "/test-validate.buj"))
                 Assert.DoesNotContain(source & "/b.txt", File.ReadAllText(ProgramFolder & "/test-validate.buj"))
+                Assert.Contains("<!--" & target & "-->", File.ReadAllText(ProgramFolder & "/test-validate.buj"))
+                Assert.Equal(target, form.ComboBox1.Text)
+                Assert.DoesNotContain("", form.ComboBox1.Items.Cast(Of String)())
 
                 File.WriteAllText(ProgramFolder & "/test-damaged.buj", "<TreeView><Node Text=")
                 Answer(ChooseFile(ProgramFolder & "/test-damaged.buj"))
