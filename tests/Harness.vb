@@ -91,6 +91,15 @@ Module Harness
     End Function
 
     ''' <summary>
+    ''' Closes the main window and shows a new one, as the program's next start does.
+    ''' </summary>
+    Public Function Restart(ByVal form As Global.BFS.Form1) As Global.BFS.Form1
+        form.Close()
+        Forms.Form1 = Nothing
+        Return Start()
+    End Function
+
+    ''' <summary>
     ''' The main window with the source folder included and the target as the destination.
     ''' </summary>
     Public Function StartIncluding(ByVal source As String, ByVal target As String) As Global.BFS.Form1

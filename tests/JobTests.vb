@@ -45,10 +45,8 @@ Public Class JobTests
                 Mark(form, Reveal(form, source & "/a.txt"), 2)
                 Answer(SaveAs("test-open"))
                 form.ToolStripButton5.PerformClick()
-                form.Close()
-                Forms.Form1 = Nothing
 
-                form = Start()
+                form = Restart(form)
                 Answer(ChooseFile(ProgramFolder & "/test-open.buj"))
                 form.ToolStripButton1.PerformClick()
                 Assert.Equal(target, form.ComboBox1.Text)
@@ -66,6 +64,8 @@ Public Class JobTests
                 Dim source As String = NewFolder(), target As String = NewFolder()
                 Write(source & "/a.txt", "a")
                 Write(source & "/b.txt", "b")
+                Global.BFS.My.MySettings.Default.destinations = New Specialized.StringCollection From {"/tmp"}
+                Global.BFS.My.MySettings.Default.Save()
                 Dim form As Global.BFS.Form1 = Start()
                 form.ComboBox1.Text = target
                 Mark(form, Reveal(form, source & "/a.txt"))
@@ -73,11 +73,7 @@ Public Class JobTests
                 Answer(SaveAs("test-validate"))
                 form.ToolStripButton5.PerformClick()
                 File.Delete(source & "/b.txt")
-                form.Close()
-                Forms.Form1 = Nothing
-                Global.BFS.My.MySettings.Default.destinations = New Specialized.StringCollection From {"/tmp"}
-                Global.BFS.My.MySettings.Default.Save()
-                form = Start()
+                form = Restart(form)
 
                 Answer(ChooseFile(ProgramFolder & "/test-validate.buj"))
                 form.ToolStripButton1.PerformClick()
@@ -240,12 +236,10 @@ Public Class JobTests
                 Dim form As Global.BFS.Form1 = StartIncluding(source, target)
                 Answer(SaveAs("test-own-destination"))
                 form.ToolStripButton5.PerformClick()
-                form.Close()
-                Forms.Form1 = Nothing
 
                 ' As the task starts it: in the program's folder, with the job's name.
                 Environment.CurrentDirectory = ProgramFolder
-                form = Start()
+                form = Restart(form)
                 Global.BFS.Module1.scheduledJobName = "test-own-destination.buj"
                 Invoke(form, "doscheduledjob", "test-own-destination.buj")
                 Assert.True(WaitFor(Function() form.IsDisposed))

@@ -63,9 +63,7 @@ Public Class MainWindowTests
                     Answer(Click("OK"))
                     form.Button4.PerformClick()
                 Next
-                form.Close()
-                Forms.Form1 = Nothing
-                form = Start()
+                form = Restart(form)
                 Assert.Contains(target, form.ComboBox1.Items.Cast(Of String)())
                 Assert.Contains(other, Global.BFS.My.MySettings.Default.destinations.Cast(Of String)())
 
