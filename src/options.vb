@@ -53,12 +53,13 @@ Public Class options
                 editing = False
 
                 'set up task form for new task
+                taskconfig.ComboBox2.SelectedItem = "Weekly"
                 taskconfig.GroupBox_weekly.Visible = True
                 taskconfig.GroupBox_monthly.Visible = False
                 taskconfig.everyweek.SelectedItem = 1
 
 
-                taskconfig.ShowDialog()
+                Me.DialogResult = taskconfig.ShowDialog()
                 If Me.DialogResult = Windows.Forms.DialogResult.Cancel Then
                     taskconfig.Dispose()
                 Else
@@ -218,6 +219,13 @@ Public Class options
             Dim ts As New Microsoft.Win32.TaskScheduler.TaskService
             Dim td As Microsoft.Win32.TaskScheduler.Task = ts.GetTask(ListBox1.SelectedItem)
             Dim tdd As Microsoft.Win32.TaskScheduler.TaskDefinition = td.Definition()
+            ' The task dialog shows a weekly or a monthly schedule, so a task with neither is not
+            ' edited here.
+            If tdd.Triggers.Count = 0 OrElse (tdd.Triggers(0).TriggerType <> Microsoft.Win32.TaskScheduler.TaskTriggerType.Weekly And tdd.Triggers(0).TriggerType <> Microsoft.Win32.TaskScheduler.TaskTriggerType.Monthly) Then
+                MsgBox("The BFS task in Windows Scheduler has no weekly or monthly schedule." + vbCrLf + vbCrLf + _
+                       "Edit task using windows or delete and re-add the task.", MsgBoxStyle.Exclamation, "Edit cancelled...")
+                Exit Sub
+            End If
 
             'get trigger
 
@@ -272,11 +280,12 @@ Public Class options
                     ' Parses the week count from the trigger text: the slice starts three
                     ' characters before "weeks", so " 2 weeks" trims to "2 weeks" and gives 2, and
                     ' "12 weeks" gives 12. Only one or two digits fit. Text without "weeks" means
-                    ' every week.
+                    ' every week; text with no number there gives 0, which leaves the frequency to
+                    ' be picked.
                     return_text = Mid(temptxt, inx - 3, temptxt.Length - inx)
                     inxx = InStr(Trim(return_text), " ", CompareMethod.Text)
                     return_text = Trim(Mid(return_text, 1, inxx))
-                    out_weeks = CInt(return_text)
+                    out_weeks = Val(return_text)
                 Else
                     out_weeks = 1
                 End If
@@ -300,14 +309,15 @@ Public Class options
 
                 ' " on day " is 8 characters, so inx + 8 is the first digit. For example " on day
                 ' 15 of every month" leaves "15 of every month", and the text up to the first
-                ' space gives 15. This expects exactly one number after " on day ".
+                ' space gives 15. This expects exactly one number after " on day "; text with no
+                ' number there gives 0, which leaves the day to be picked.
                 return_text = Mid(temptxt, inx + 8, temptxt.Length - inx)
 
                 inxx = InStr(Trim(return_text), " ", CompareMethod.Text)
 
                 return_text = Trim(Mid(return_text, 1, inxx))
 
-                out_day = CInt(return_text)
+                out_day = Val(return_text)
 
 
                 taskconfig.dayofmonth.Text = CStr(out_day)
@@ -430,7 +440,7 @@ Public Class options
                 Exit Sub
             End If
 
-            taskconfig.ShowDialog()
+            Me.DialogResult = taskconfig.ShowDialog()
             Me.BringToFront()
 
             If Me.DialogResult = Windows.Forms.DialogResult.Cancel Then

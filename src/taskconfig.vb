@@ -1,11 +1,11 @@
 ''' <summary>
-''' Dialog for naming a scheduled task and choosing a weekly or monthly schedule. The result is
-''' reported through options.DialogResult, not this form's own DialogResult.
+''' Dialog for naming a scheduled task and choosing a weekly or monthly schedule. Its own
+''' DialogResult, OK only from the OK button and Cancel however else it is closed, is what
+''' ShowDialog returns to options, which keeps it as its own DialogResult.
 ''' </summary>
 Public Class taskconfig
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        ' The options form reads the outcome from its own DialogResult, so it is set there before
-        ' closing.
+        ' Closing makes this form's own DialogResult Cancel, which options takes from ShowDialog.
         options.DialogResult = Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
@@ -59,13 +59,6 @@ Public Class taskconfig
                 Exit Sub
             End If
         Next
-
-        ' The name is added before the schedule checks below, so a later Exit Sub leaves it in the
-        ' list.
-        If Not options.ListBox1.Items.Contains(TextBox1.Text) Then
-            options.ListBox1.Items.Add(TextBox1.Text)
-            options.ListBox1.SelectedItem = TextBox1.Text
-        End If
 
         If GroupBox_weekly.Visible Then
             If Not CheckBox_mon.Checked Then
@@ -206,7 +199,13 @@ Public Class taskconfig
             End If
         End If
 
-        options.DialogResult = Windows.Forms.DialogResult.OK
+        ' The name is added once the checks have passed, so a refused try leaves no name behind.
+        If Not options.ListBox1.Items.Contains(TextBox1.Text) Then
+            options.ListBox1.Items.Add(TextBox1.Text)
+            options.ListBox1.SelectedItem = TextBox1.Text
+        End If
+
+        Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
 

@@ -107,4 +107,57 @@ Public Class ScheduleTests
                 schedule.Button3.PerformClick()
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub The_task_dialog_saves_only_what_is_confirmed_and_a_task_without_a_weekly_or_monthly_schedule_is_not_edited()
+        Run(Sub()
+                Dim task As String = "test dialog " & Guid.NewGuid().ToString("N").Substring(0, 6)
+                Dim schedule As Global.BFS.options = OpenSchedule("test-dialog")
+                Dim stayed As Boolean
+                ' The kind is left as the dialog opens; confirmed with no day, then with one.
+                Answer(Sub(dialog)
+                           Dim config As Global.BFS.taskconfig = dialog
+                           config.TextBox1.Text = task
+                           config.CheckBox_mon.Checked = False
+                           config.everyweek.SelectedItem = "1"
+                           config.Button1.PerformClick()
+                           config.CheckBox_wed.Checked = True
+                           config.Button1.PerformClick()
+                           stayed = config.Visible
+                           If stayed Then config.Button2.PerformClick()
+                       End Sub)
+                schedule.Button2.PerformClick()
+                Assert.False(stayed)
+                Assert.Equal({"Task Schedule", "Day(s) not selected...", "Scheduled Task..."}, Dialogs)
+                Dim scheduler As New Microsoft.Win32.TaskScheduler.TaskService
+                Assert.EndsWith("every Wednesday", scheduler.GetTask(task).Definition.Triggers(0).ToString())
+
+                ' Closed by its window (Alt+F4), the dialog changes nothing, in an add or an edit.
+                Reopen(schedule)
+                schedule.ListBox1.SelectedItem = task
+                schedule.ListBox2.SelectedItem = "test-dialog"
+                Answer(Sub(dialog) dialog.Close())
+                schedule.Button2.PerformClick()
+                Answer(Sub(dialog)
+                           DirectCast(dialog, Global.BFS.taskconfig).CheckBox_fri.Checked = True
+                           dialog.Close()
+                       End Sub)
+                schedule.Button4.PerformClick()
+                Assert.Equal("Task Schedule", Dialogs.Last())
+                Assert.EndsWith("every Wednesday", scheduler.GetTask(task).Definition.Triggers(0).ToString())
+                Assert.Contains(task, schedule.ListBox1.Items.Cast(Of String)())
+
+                ' A task made elsewhere, with no schedule, is refused.
+                Dim definition As Microsoft.Win32.TaskScheduler.TaskDefinition = scheduler.NewTask()
+                definition.Actions.Add(New Microsoft.Win32.TaskScheduler.ExecAction(ProgramFolder & "\Backup Folder Sync.exe", """test-dialog.buj""", ProgramFolder))
+                scheduler.RootFolder.RegisterTaskDefinition(task & " untimed", definition)
+                Reopen(schedule)
+                schedule.ListBox1.SelectedItem = task & " untimed"
+                schedule.Button4.PerformClick()
+                Assert.Equal("Edit cancelled...", Dialogs.Last())
+                schedule.Button3.PerformClick()
+                schedule.ListBox1.SelectedItem = task
+                schedule.Button3.PerformClick()
+            End Sub)
+    End Sub
 End Class
