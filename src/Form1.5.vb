@@ -115,7 +115,7 @@ Partial Public Class Form1
     End Sub
     Private Sub ToolStripButton5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton5.Click
         If backupjobname = "" Then
-            SaveJobDialog.ShowDialog()
+            DialogResult = SaveJobDialog.ShowDialog()
             SaveJobDialog.Dispose()
             If DialogResult = Windows.Forms.DialogResult.Cancel Then
                 Exit Sub
@@ -356,7 +356,7 @@ Partial Public Class Form1
             ToolStripButton9.Enabled = False
             destinationsContextMenuStrip.Enabled = False
 
-            restore_options.ShowDialog()
+            DialogResult = restore_options.ShowDialog()
 
             If DialogResult = Windows.Forms.DialogResult.Cancel Then
                 ToolStripButton1.Enabled = False

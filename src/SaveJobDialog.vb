@@ -1,6 +1,7 @@
 ''' <summary>
-''' Asks the name of a new backup job. The result is reported through Form1.DialogResult, the way
-''' taskconfig reports to options.
+''' Asks the name of a new backup job. Its own DialogResult, OK only from the OK button and Cancel
+''' however else it is closed, is what ShowDialog returns to Form1, which keeps it as its own
+''' DialogResult, the way options takes taskconfig's.
 ''' </summary>
 Public Class SaveJobDialog
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
@@ -14,7 +15,7 @@ Public Class SaveJobDialog
         ' Jobs are kept in the program folder, where the schedule window lists them and a scheduled
         ' run opens them.
         backupjobname = My.Application.Info.DirectoryPath & "\" & jobname & ".buj"
-        Form1.DialogResult = Windows.Forms.DialogResult.OK
+        Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
 

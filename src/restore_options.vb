@@ -1,7 +1,8 @@
 ''' <summary>
 ''' Restore choices, read by build_robo: whether newer files at the target are kept, and whether
-''' the items go back to their original places or into another folder. The result is reported
-''' through Form1.DialogResult, the way taskconfig reports to options.
+''' the items go back to their original places or into another folder. Its own DialogResult, OK
+''' only from the OK button and Cancel however else it is closed, is what ShowDialog returns to
+''' Form1, which keeps it as its own DialogResult, the way options takes taskconfig's.
 ''' </summary>
 Public Class restore_options
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
@@ -15,7 +16,7 @@ Public Class restore_options
         End If
         alternativeRestorePath = RadioButton2.Checked
         restore_only_older_files = CheckBox1.Checked
-        Form1.DialogResult = Windows.Forms.DialogResult.OK
+        Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
 

@@ -257,6 +257,11 @@ Public Class JobTests
     Public Sub The_save_dialog_refuses_names_that_cannot_be_files_and_cancel_saves_nothing()
         Run(Sub()
                 Dim form As Global.BFS.Form1 = Start()
+                ' Closed by its window (Alt+F4).
+                Answer(Sub(dialog) dialog.Close())
+                form.ToolStripButton5.PerformClick()
+                Assert.Equal(DialogResult.Cancel, form.DialogResult)
+                Dialogs.Clear()
                 Dim refused As New List(Of Boolean)
                 Answer(Sub(dialog)
                            Dim save As Global.BFS.SaveJobDialog = dialog

@@ -63,6 +63,11 @@ Public Class RestoreTests
                 Write(source & "/a.txt", "a")
                 Dim form As Global.BFS.Form1 = BrowseBackup(source, NewFolder())
                 File.Delete(source & "/a.txt")
+                ' Closed by its window (Alt+F4).
+                Answer(Sub(dialog) dialog.Close())
+                form.ToolStripButton9.PerformClick()
+                Assert.False(File.Exists(source & "/a.txt"))
+                Pump(0.5)
                 Dim stayed As Boolean
                 Answer(Sub(dialog)
                            Dim options As Global.BFS.restore_options = dialog
