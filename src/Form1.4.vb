@@ -430,7 +430,9 @@ label1:
         Dim textstring As String
         Dim textstring2 As String
         Dim Result As Object
-        For Each tmpNode In trNodeCollection
+        ' The walk goes over a copy of the collection, so a node removed from it does not make
+        ' the loop skip the next one.
+        For Each tmpNode In New ArrayList(trNodeCollection)
             ' Every visited node advances the bar, so progcnt has to stay within the Maximum set
             ' from GetTotalNodes before this walk.
             Form2.ProgressBar1.Value = progcnt
@@ -497,7 +499,7 @@ label1:
 nextone1:
         Next
         Dim tmpNode2 As TreeNode
-        For Each tmpNode2 In trNodeCollection
+        For Each tmpNode2 In New ArrayList(trNodeCollection)
             Try
                 If tmpNode2.ImageIndex = 10 Then
                     tmpNode2.Nodes.Clear()

@@ -49,12 +49,13 @@ Partial Public Class Form1
                 ' containing folder, and the node text becomes the file filter.
                 If n.ImageIndex = 6 Then
                     If Not n.Parent.ImageIndex = 4 Then
+                        ' Only the file name at the end is cut, not the same text in a folder's name.
                         If n.Level = 2 Then
-                            path = Replace(path, "\" & n.Text, "")
+                            path = path.Substring(0, path.Length - n.Text.Length - 1)
                             destfolder = Replace(destfolder, n.Text, "") & "\"
                         Else
-                            path = Replace(path, "\" & n.Text, "")
-                            destfolder = Replace(destfolder, "\" & n.Text, "")
+                            path = path.Substring(0, path.Length - n.Text.Length - 1)
+                            If destfolder.EndsWith("\" & n.Text) Then destfolder = destfolder.Substring(0, destfolder.Length - n.Text.Length - 1)
                         End If
                         sometext = sometext & vbCrLf & Chr(34) & My.Application.Info.DirectoryPath & "\zot.exe" & Chr(34) & " " & Chr(34) & path & Chr(34) & " " & Chr(34) & destfolder & Chr(34) & " " & Chr(34) & n.Text & Chr(34) & " " & "/XX /NJH /NJS /NDL /DST /NP /R:0 /W:0 /XJ"
                         If ToolStripButton4.Checked Then sometext = sometext & " /L"

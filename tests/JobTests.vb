@@ -64,27 +64,39 @@ Public Class JobTests
                 Dim source As String = NewFolder(), target As String = NewFolder()
                 Write(source & "/a.txt", "a")
                 Write(source & "/b.txt", "b")
+                Write(source & "/c.txt", "c")
                 Global.BFS.My.MySettings.Default.destinations = New Specialized.StringCollection From {"/tmp"}
                 Global.BFS.My.MySettings.Default.Save()
                 Dim form As Global.BFS.Form1 = Start()
                 form.ComboBox1.Text = target
-                Mark(form, Reveal(form, source & "/a.txt"))
-                Mark(form, Reveal(form, source & "/b.txt"))
+                For Each name As String In {"a", "b", "c"}
+                    Mark(form, Reveal(form, source & "/" & name & ".txt"))
+                Next
                 Answer(SaveAs("test-validate"))
                 form.ToolStripButton5.PerformClick()
                 File.Delete(source & "/b.txt")
+                File.Delete(source & "/c.txt")
                 form = Restart(form)
 
                 Answer(ChooseFile(ProgramFolder & "/test-validate.buj"))
                 form.ToolStripButton1.PerformClick()
                 Assert.Contains("b.txt' no longer exists on Source, removed from job.", form.TextBox2.Text)
-                Assert.EndsWith("Backup Job Validation Complete - 1 Errors", form.TextBox2.Text)
+                Assert.Contains("c.txt' no longer exists on Source, removed from job.", form.TextBox2.Text)
+                Assert.EndsWith("Backup Job Validation Complete - 2 Errors", form.TextBox2.Text)
                 Assert.DoesNotContain(form.TreeView1.Nodes.Find("b.txt", True), Function(n) n.Tag = source & "/b.txt")
                 Assert.Contains(source & "/a.txt", File.ReadAllText(ProgramFolder & "/test-validate.buj"))
                 Assert.DoesNotContain(source & "/b.txt", File.ReadAllText(ProgramFolder & "/test-validate.buj"))
+                Assert.DoesNotContain(source & "/c.txt", File.ReadAllText(ProgramFolder & "/test-validate.buj"))
                 Assert.Contains("<!--" & target & "-->", File.ReadAllText(ProgramFolder & "/test-validate.buj"))
                 Assert.Equal(target, form.ComboBox1.Text)
                 Assert.DoesNotContain("", form.ComboBox1.Items.Cast(Of String)())
+
+                ' Two drives that are gone, side by side.
+                File.WriteAllText(ProgramFolder & "/test-drives.buj", "<TreeView><Node Text=""Q:\"" Name=""Q:\"" ImageIndex=""8"" SelectedImageIndex=""8"" Checked=""True"" Expanded=""False"" /><Node Text=""R:\"" Name=""R:\"" ImageIndex=""8"" SelectedImageIndex=""8"" Checked=""True"" Expanded=""False"" /></TreeView>")
+                Answer(ChooseFile(ProgramFolder & "/test-drives.buj"))
+                form.ToolStripButton1.PerformClick()
+                Assert.EndsWith("Backup Job Validation Complete - 2 Errors", form.TextBox2.Text)
+                Assert.Equal(0, form.TreeView1.Nodes.Count)
 
                 File.WriteAllText(ProgramFolder & "/test-damaged.buj", "<TreeView><Node Text=")
                 Answer(ChooseFile(ProgramFolder & "/test-damaged.buj"))

@@ -23,6 +23,7 @@ Public Class RestoreTests
                 Dim source As String = NewFolder(), other As String = NewFolder()
                 Write(source & "/a.txt", "a")
                 Write(source & "/sub/b.txt", "b")
+                Write(source & "/notes/note", "n")
                 For i As Integer = 1 To 15
                     Write(source & "/many/" & i & ".txt", i)
                 Next
@@ -51,8 +52,19 @@ Public Class RestoreTests
                 For i As Integer = 1 To 15
                     Assert.Contains("/many/" & i & ".txt" & vbCrLf, form.TextBox2.Text)
                 Next
-                Assert.Contains("New Files: " & vbTab & vbTab & vbTab & "17", form.TextBox2.Text)
+                Assert.Contains("New Files: " & vbTab & vbTab & vbTab & "18", form.TextBox2.Text)
                 Assert.True(form.ToolStripButton9.Enabled And Not form.ToolStripButton2.Enabled)
+
+                ' A file alone, whose name begins its folder's name.
+                File.Delete(source & "/notes/note")
+                Mark(form, Reveal(form, "_Drive (BFS)" & source), 3)
+                Mark(form, Reveal(form, "_Drive (BFS)" & source & "/notes/note"))
+                Answer(Sub(dialog)
+                           DirectCast(dialog, Global.BFS.restore_options).RadioButton1.Checked = True
+                           Click("OK")(dialog)
+                       End Sub)
+                Restore(form)
+                Assert.Equal("n", File.ReadAllText(source & "/notes/note"))
             End Sub)
     End Sub
 
