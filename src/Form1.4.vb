@@ -304,7 +304,10 @@ Partial Public Class Form1
                 End Try
                 'kill any zip process
                 For Each Proc As Process In Process.GetProcessesByName("zot")
-                    Proc.Kill()
+                    Try
+                        Proc.Kill()
+                    Catch
+                    End Try
                 Next
                 Exit Sub
             End If
@@ -320,11 +323,11 @@ Partial Public Class Form1
     Private Function calc_time(ByVal startdate As DateTime, ByVal enddate As DateTime)
         Dim dateDiff As TimeSpan = enddate.Subtract(starttime)
         Dim backup_time_hours, backup_time_minutes, backup_time_seconds As Double
-        ' These are the components of the span, not totals: 5430 seconds shows as 1 hours, 30
-        ' minutes and 30 seconds.
+        ' The whole hours, then the minutes and seconds left over: 5430 seconds shows as 1 hours,
+        ' 30 minutes and 30 seconds, and a run of a day and an hour as 25 hours.
         backup_time_seconds = dateDiff.Seconds
         backup_time_minutes = dateDiff.Minutes
-        backup_time_hours = dateDiff.Hours
+        backup_time_hours = Int(dateDiff.TotalHours)
         Return " - Duration: " & backup_time_hours & " hours, " & backup_time_minutes & " minutes and " & backup_time_seconds & " seconds."
     End Function
 

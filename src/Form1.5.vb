@@ -106,6 +106,7 @@ Partial Public Class Form1
                 Dim fs As New FileStream(My.Application.Info.DirectoryPath & "\lastbackuplog.txt", FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                 Dim reader As New StreamReader(fs)
                 TextBox2.Text = reader.ReadToEnd()
+                reader.Close()
             Catch
                 MsgBox("An error occured opening the backup report.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Error...")
             End Try
@@ -151,8 +152,12 @@ Partial Public Class Form1
             ' This trims the array to the hiddenArrayCnt recorded entries; a count of 0 gives an
             ' empty array. SetAttr to Normal replaces every attribute the path had.
             ReDim Preserve hiddenArray(hiddenArrayCnt - 1)
+            ' A path that cannot be changed is passed over, so the others are still set.
             For cc = 0 To hiddenArray.Length - 1
-                SetAttr(hiddenArray(cc), FileAttribute.Normal)
+                Try
+                    SetAttr(hiddenArray(cc), FileAttribute.Normal)
+                Catch
+                End Try
             Next
 
 

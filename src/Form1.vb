@@ -66,7 +66,10 @@ Partial Public Class Form1
 
         ' Ends every running process named zot, including any not started through Proc.
         For Each Proc2 As System.Diagnostics.Process In System.Diagnostics.Process.GetProcessesByName("zot")
-            Proc2.Kill()
+            Try
+                Proc2.Kill()
+            Catch
+            End Try
         Next
 
 
@@ -144,6 +147,7 @@ Partial Public Class Form1
             Dim StringColl As New StringCollection
 
             StringColl.Add(String.Format("{0}", Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments).ToString))
+            ComboBox1.Items.Add(StringColl(0))
 
             My.Settings.destinations = StringColl
 
