@@ -21,7 +21,6 @@ Public Class restore_options
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        Form1.DialogResult = Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 
