@@ -1,8 +1,8 @@
 ' Stand-in, built off Windows, for robocopy, which the program carries as zot.exe. It copies for
 ' the switches that the program's commands use (source, destination, *.* or one file name, /E,
 ' /MIR, /XX, /XO, /L, /XD, /XF, /XJ; others are taken and ignored) and prints a line per file in
-' the form that DisplayOutput (Form1.4.vb) reads. Paths may be joined with backslashes, and a
-' leading drive ("C:", or a bare ":") stands for the one root "/".
+' the form that DisplayOutput (Form1.OutputAndValidation.vb) reads. Paths may be joined with
+' backslashes, and a leading drive ("C:", or a bare ":") stands for the one root "/".
 
 Imports System.IO
 
