@@ -47,23 +47,23 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' MouseDown fires before NodeMouseClick, so the mode set here decides what the click does. The
-    ''' modifier tests are exact matches, so Ctrl+Shift+right-click falls through to mode 1.
+    ''' modifier tests are exact matches, so Ctrl+Shift+right-click falls through to Include.
     ''' </summary>
     Private Sub TreeView1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TreeView1.MouseDown
         If MouseButtons = Windows.Forms.MouseButtons.Right Then
             If Control.ModifierKeys = Keys.Control Then
-                BackupModeSelected = 2
+                BackupModeSelected = BackupMode.Exclude
             ElseIf Control.ModifierKeys = Keys.Shift Then
-                BackupModeSelected = 3
+                BackupModeSelected = BackupMode.Normal
             Else
-                BackupModeSelected = 1
+                BackupModeSelected = BackupMode.Include
             End If
         End If
 
-        ' A left click sets mode 0, which matches no branch below, so selecting a node never
+        ' A left click sets Ignore, which matches no branch below, so selecting a node never
         ' changes its mark.
         If Control.MouseButtons = Windows.Forms.MouseButtons.Left Then
-            BackupModeSelected = 0
+            BackupModeSelected = BackupMode.Ignore
         End If
 
     End Sub
@@ -74,13 +74,13 @@ Partial Public Class Form1
             If e.Node.Text = destination Then Exit Sub
         End If
         ' SelectedImageIndex holds each node's mark. 0/1 is a plain folder, 2 a file, 3 a drive
-        ' root, 10 a reparse point. 4, 6 and 8 are mode-1 marks for folder, file and root; 5, 7
-        ' and 9 are the mode-2 marks.
+        ' root, 10 a reparse point. 4, 6 and 8 are the Include marks for folder, file and root;
+        ' 5, 7 and 9 are the Exclude marks.
         If e.Node.SelectedImageIndex = 10 Then Exit Sub 'Do nothing handles nodes that have been disabled when a symlink is clicked
 
-        ' Mode 1 toggles. A node already carrying any mark from 4 to 9 goes back to its plain
-        ' image, and a plain node gets the mode-1 mark.
-        If BackupModeSelected = 1 Then
+        ' Include toggles. A node already carrying any mark from 4 to 9 goes back to its plain
+        ' image, and a plain node gets the Include mark.
+        If BackupModeSelected = BackupMode.Include Then
             If e.Node.SelectedImageIndex = 4 Or e.Node.SelectedImageIndex = 6 Or e.Node.SelectedImageIndex = 5 Or e.Node.SelectedImageIndex = 7 Or e.Node.SelectedImageIndex = 8 Or e.Node.SelectedImageIndex = 9 Then
                 If e.Node.SelectedImageIndex = 8 Or e.Node.SelectedImageIndex = 9 Or e.Node.SelectedImageIndex = 3 Then
                     e.Node.SelectedImageIndex = 3
@@ -114,9 +114,9 @@ Partial Public Class Form1
             End If
         End If
 
-        ' Mode 2 only sets its mark and never toggles. The folder, file and root groups never
+        ' Exclude only sets its mark and never toggles. The folder, file and root groups never
         ' overlap after assignment, so the checks can run in sequence.
-        If BackupModeSelected = 2 Then
+        If BackupModeSelected = BackupMode.Exclude Then
             If (e.Node.SelectedImageIndex = 4 Or e.Node.SelectedImageIndex = 5 Or e.Node.SelectedImageIndex = 0 Or e.Node.SelectedImageIndex = 1) Then
                 e.Node.SelectedImageIndex = 5
                 e.Node.ImageIndex = 5
@@ -133,8 +133,8 @@ Partial Public Class Form1
             End If
         End If
 
-        ' Mode 3 clears any mark back to the plain image.
-        If BackupModeSelected = 3 Then
+        ' Normal clears any mark back to the plain image.
+        If BackupModeSelected = BackupMode.Normal Then
             If e.Node.SelectedImageIndex = 8 Or e.Node.SelectedImageIndex = 9 Or e.Node.SelectedImageIndex = 3 Then
                 e.Node.SelectedImageIndex = 3
                 e.Node.ImageIndex = 3

@@ -39,5 +39,5 @@ Module Module1
     Public backupjobname As String
     Public starttime As Date
     Public dayoweek As Short
-    Public BackupModeSelected As String
+    Public BackupModeSelected As BackupMode
 End Module

@@ -230,7 +230,7 @@ Module Harness
     ''' A right click on the node, with the keys that choose its mark: none includes, Control
     ''' excludes, Shift clears.
     ''' </summary>
-    Public Sub Mark(ByVal form As Global.BFS.Form1, ByVal node As TreeNode, Optional ByVal mode As Integer = 1)
+    Public Sub Mark(ByVal form As Global.BFS.Form1, ByVal node As TreeNode, Optional ByVal mode As BackupMode = BackupMode.Include)
         Global.BFS.Module1.BackupModeSelected = mode
         Invoke(form, "TreeView1_NodeMouseClick", form.TreeView1, New TreeNodeMouseClickEventArgs(node, MouseButtons.Right, 1, 0, 0))
     End Sub

@@ -13,8 +13,8 @@ Public Class JobTests
                     Write(source & "/many/" & i & ".txt", i)
                 Next
                 Dim form As Global.BFS.Form1 = StartIncluding(source, target)
-                Mark(form, Reveal(form, source & "/skip"), 2)
-                Mark(form, Reveal(form, source & "/d.txt"), 2)
+                Mark(form, Reveal(form, source & "/skip"), BackupMode.Exclude)
+                Mark(form, Reveal(form, source & "/d.txt"), BackupMode.Exclude)
                 Answer(SaveAs("test-backup"))
                 Backup(form)
                 Dim copy As String = target & "/_Drive (BFS)" & source
@@ -42,7 +42,7 @@ Public Class JobTests
                 Dim form As Global.BFS.Form1 = Start()
                 form.ComboBox1.Text = target
                 Mark(form, Reveal(form, source & "/sub/b.txt"))
-                Mark(form, Reveal(form, source & "/a.txt"), 2)
+                Mark(form, Reveal(form, source & "/a.txt"), BackupMode.Exclude)
                 Answer(SaveAs("test-open"))
                 form.ToolStripButton5.PerformClick()
 
@@ -162,9 +162,9 @@ Public Class JobTests
                 Write(source & "/d/d.txt", "d")
                 Write(source & "/e.txt", "e")
                 Dim form As Global.BFS.Form1 = StartIncluding(source, target)
-                Mark(form, Reveal(form, source & "/b"), 2)
+                Mark(form, Reveal(form, source & "/b"), BackupMode.Exclude)
                 Mark(form, Reveal(form, source & "/b/c"))
-                Mark(form, Reveal(form, source & "/d"), 2)
+                Mark(form, Reveal(form, source & "/d"), BackupMode.Exclude)
                 Answer(SaveAs("test-nested"))
                 Backup(form)
                 Dim copy As String = target & "/_Drive (BFS)" & source

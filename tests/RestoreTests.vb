@@ -57,7 +57,7 @@ Public Class RestoreTests
 
                 ' A file alone, whose name begins its folder's name.
                 File.Delete(source & "/notes/note")
-                Mark(form, Reveal(form, "_Drive (BFS)" & source), 3)
+                Mark(form, Reveal(form, "_Drive (BFS)" & source), BackupMode.Normal)
                 Mark(form, Reveal(form, "_Drive (BFS)" & source & "/notes/note"))
                 Answer(Sub(dialog)
                            DirectCast(dialog, Global.BFS.restore_options).RadioButton1.Checked = True
