@@ -337,7 +337,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ToolStripButton6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton6.Click
-        Dim answer As MsgBoxResult
+        Dim answer As DialogResult
         If BackingUp = False And Restoring = False Then
             Exit Sub
         End If
@@ -347,10 +347,8 @@ Partial Public Class Form1
         If BackingUp = True Then
             answer = MessageBox.Show("Cancel the Backup?", "Confim cancel...", MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
         End If
-        ' MessageBox.Show returns a DialogResult, which is compared here with MsgBoxResult. Both
-        ' give No the value 7, so the test holds. If both flags are set, the backup question is
-        ' the one asked.
-        If answer = MsgBoxResult.No Then
+        ' If both flags are set, the backup question is the one asked.
+        If answer = Windows.Forms.DialogResult.No Then
             Exit Sub
         End If
         cancel_threads = True

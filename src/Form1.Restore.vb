@@ -48,8 +48,8 @@ Partial Public Class Form1
 
     End Sub
     Private Sub ClearDestinationsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ClearDestinationsToolStripMenuItem.Click
-        Dim result As MsgBoxResult = MessageBox.Show("Are you sure you wish to remove all backup destinations?", "Confirm...", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
-        If result = MsgBoxResult.No Then
+        Dim result As DialogResult = MessageBox.Show("Are you sure you wish to remove all backup destinations?", "Confirm...", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
+        If result = Windows.Forms.DialogResult.No Then
             Exit Sub
         End If
         ComboBox1.Items.Clear()

@@ -192,8 +192,8 @@ Public Class options
             If ListBox1.SelectedItem = "" Then
                 MsgBox("Select a scheduled task from the list.", vbInformation, "No scheduled task selected")
             Else
-                Dim msg As MsgBoxResult = MessageBox.Show("Confirm you wish to delete the Windows Scheduler Task " & ListBox1.SelectedItem & "?", "Confirm delete...", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
-                If msg = Microsoft.VisualBasic.MsgBoxResult.No Then
+                Dim msg As DialogResult = MessageBox.Show("Confirm you wish to delete the Windows Scheduler Task " & ListBox1.SelectedItem & "?", "Confirm delete...", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
+                If msg = Windows.Forms.DialogResult.No Then
                     Exit Sub
                 End If
 
