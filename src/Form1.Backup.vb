@@ -1,8 +1,3 @@
-Option Explicit On
-
-Imports Microsoft.Win32.TaskScheduler
-
-
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 

@@ -31,7 +31,6 @@ Partial Public Class Form1
         If Line.Contains("The system cannot find the file specified") Then
             Line = "  File not found - Skipped"
         ElseIf Line.Contains("ERROR 2") Then
-            FileError2 = ""
             ' "Copying File" is 12 characters long, so Mid starts just after it and keeps the rest
             ' of the line, including the leading space. For "... Copying File C:\Data\a.txt" the
             ' entry is " C:\Data\a.txt". If the phrase is absent, InStr gives 0 and Mid starts at
@@ -65,7 +64,6 @@ Partial Public Class Form1
         ElseIf Line.Contains("The system cannot find the path specified") Then
             Line = "  Path not found - Skipped"
         ElseIf Line.Contains("ERROR 3") Then
-            FileError3 = ""
             FileError3 = Mid(Line, InStr(Line, "Copying File", CompareMethod.Text) + 12)
             files_skipped = files_skipped & "  " & FileError3 & vbCrLf
             files_skipped_cnt = files_skipped_cnt + 1
@@ -91,7 +89,6 @@ Partial Public Class Form1
         ElseIf Line.Contains("The process cannot access the file because it is being used by another process") Then
             Line = "  File in use - Skipped"
         ElseIf Line.Contains("ERROR 32") Then
-            FileError32 = ""
             FileError32 = Mid(Line, InStr(Line, "Copying File", CompareMethod.Text) + 12)
             files_skipped = files_skipped & "  " & FileError32 & vbCrLf
             files_skipped_cnt = files_skipped_cnt + 1
@@ -117,7 +114,6 @@ Partial Public Class Form1
         ElseIf Line.Contains("Access is denied") Then
             Line = "  Access denied - Skipped"
         ElseIf Line.Contains("ERROR 5") Then
-            FileError5 = ""
             FileError5 = Mid(Line, InStr(Line, "Copying File", CompareMethod.Text) + 12)
             files_skipped = files_skipped & "  " & FileError5 & vbCrLf
             files_skipped_cnt = files_skipped_cnt + 1
@@ -143,7 +139,6 @@ Partial Public Class Form1
         ElseIf Line.Contains("The network path was not found") Then
             Line = "  Network path not found - Skipped"
         ElseIf Line.Contains("ERROR 53") Then
-            FileError53 = ""
             FileError53 = Mid(Line, InStr(Line, "Copying File", CompareMethod.Text) + 12)
             files_skipped = files_skipped & "  " & FileError53 & vbCrLf
             files_skipped_cnt = files_skipped_cnt + 1
@@ -169,7 +164,6 @@ Partial Public Class Form1
         ElseIf Line.Contains("The specified network name is no longer available") Then
             Line = "  Network name no longer available - Skipped"
         ElseIf Line.Contains("ERROR 64") Then
-            FileError64 = ""
             FileError64 = Mid(Line, InStr(Line, "Copying File", CompareMethod.Text) + 12)
             files_skipped = files_skipped & "  " & FileError64 & vbCrLf
             files_skipped_cnt = files_skipped_cnt + 1
@@ -195,7 +189,6 @@ Partial Public Class Form1
         ElseIf Line.Contains("The network name cannot be found") Then
             Line = "  Network name cannot be found - Skipped"
         ElseIf Line.Contains("ERROR 67") Then
-            FileError67 = ""
             FileError67 = Mid(Line, InStr(Line, "Copying File", CompareMethod.Text) + 12)
             files_skipped = files_skipped & "  " & FileError67 & vbCrLf
             files_skipped_cnt = files_skipped_cnt + 1
@@ -221,7 +214,6 @@ Partial Public Class Form1
         ElseIf Line.Contains("Insufficient system resources exist to complete the requested") Then
             Line = "  Insufficient system resources - Skipped"
         ElseIf Line.Contains("ERROR 1450") Then
-            FileError1450 = ""
             FileError1450 = Mid(Line, InStr(Line, "Copying File", CompareMethod.Text) + 12)
             files_skipped = files_skipped & "  " & FileError1450 & vbCrLf
             files_skipped_cnt = files_skipped_cnt + 1

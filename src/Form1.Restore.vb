@@ -1,12 +1,5 @@
-Imports Microsoft.Win32
 Imports System.IO
-Imports System.Runtime.InteropServices
-Imports System.Threading
-Imports System.Text.RegularExpressions
-Imports System.Xml.XPath
 Imports System.Collections.ObjectModel
-Imports System.Net.NetworkInformation
-
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form

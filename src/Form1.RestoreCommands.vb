@@ -1,8 +1,3 @@
-Imports System.IO.Compression
-Imports System.IO
-Imports BFS.Module1
-Imports Microsoft.Win32.TaskScheduler
-
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 

@@ -367,9 +367,8 @@ isfolder:
         ComboBox1.Text = dlg.SelectedPath
         Dim stringCollection As New System.Collections.Specialized.StringCollection()
 
-        Dim i As Integer = 0
         For Each item As Object In ComboBox1.Items
-            stringCollection.Add(String.Format("{0}", item.ToString))
+            stringCollection.Add(item.ToString)
         Next
         ' The whole combo list replaces the saved setting each time, so its order and contents
         ' become the stored list.
@@ -445,9 +444,8 @@ continue1:
                     ComboBox1.Items.Add(xmlReader.Value)
                     Dim stringCollection As New System.Collections.Specialized.StringCollection()
 
-                    Dim i As Integer = 0
                     For Each item As Object In ComboBox1.Items
-                        stringCollection.Add(String.Format("{0}", item.ToString))
+                        stringCollection.Add(item.ToString)
                     Next
                     My.Settings.destinations = stringCollection
                     My.Settings.Save()

@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-Imports System.Security
 Imports System.Collections.Specialized
 
 Partial Public Class Form1
@@ -146,7 +144,7 @@ Partial Public Class Form1
         Catch
             Dim StringColl As New StringCollection
 
-            StringColl.Add(String.Format("{0}", Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments).ToString))
+            StringColl.Add(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments))
             ComboBox1.Items.Add(StringColl(0))
 
             My.Settings.destinations = StringColl

@@ -1,5 +1,3 @@
-Imports Microsoft.Win32.TaskScheduler
-
 ''' <summary>
 ''' Shared state used by the forms. build_robo reads and writes sometext, destfolder, RoboArray and
 ''' robocnt.
