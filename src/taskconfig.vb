@@ -1,3 +1,5 @@
+Imports Microsoft.Win32.TaskScheduler
+
 ''' <summary>
 ''' Dialog for naming a scheduled task and choosing a weekly or monthly schedule. Its own
 ''' DialogResult, OK only from the OK button and Cancel however else it is closed, is what
@@ -39,8 +41,7 @@ Public Class taskconfig
 
         str = Trim(TextBox1.Text)
         charlen = Len(str)
-        ' TextBox1.MaxLength is also 60.
-        If charlen > 60 Then
+        If charlen > TextBox1.MaxLength Then
             MessageBox.Show("Task Name is too long, input another.", "Invalid task name...", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBox1.Focus()
             Exit Sub
@@ -78,35 +79,34 @@ Public Class taskconfig
                 End If
             End If
 
-            ' Weekday bitmask: Sunday = 1, Monday = 2 and so on up to Saturday = 64. Monday plus
-            ' Friday gives 2 + 32 = 34.
+            ' The chosen days as a DaysOfTheWeek mask, for save_task's weekly trigger.
             dayoweek = 0
             If CheckBox_mon.Checked = True Then
-                dayoweek = dayoweek + 2
+                dayoweek = dayoweek + DaysOfTheWeek.Monday
             End If
 
             If CheckBox_tue.Checked = True Then
-                dayoweek = dayoweek + 4
+                dayoweek = dayoweek + DaysOfTheWeek.Tuesday
             End If
 
             If CheckBox_wed.Checked = True Then
-                dayoweek = dayoweek + 8
+                dayoweek = dayoweek + DaysOfTheWeek.Wednesday
             End If
 
             If CheckBox_thu.Checked = True Then
-                dayoweek = dayoweek + 16
+                dayoweek = dayoweek + DaysOfTheWeek.Thursday
             End If
 
             If CheckBox_fri.Checked = True Then
-                dayoweek = dayoweek + 32
+                dayoweek = dayoweek + DaysOfTheWeek.Friday
             End If
 
             If CheckBox_sat.Checked = True Then
-                dayoweek = dayoweek + 64
+                dayoweek = dayoweek + DaysOfTheWeek.Saturday
             End If
 
             If CheckBox_sun.Checked = True Then
-                dayoweek = dayoweek + 1
+                dayoweek = dayoweek + DaysOfTheWeek.Sunday
             End If
 
             ' everyweek has no default item, so its text stays empty until one is picked.
@@ -147,55 +147,54 @@ Public Class taskconfig
                 End If
             End If
 
-            ' dayoweek is reused as a month bitmask: January = 1 up to December = 2048. January
-            ' plus July gives 1 + 64 = 65.
+            ' dayoweek is reused for the chosen months as a MonthsOfTheYear mask.
             dayoweek = 0
             If months.CheckBox_jan.Checked = True Then
-                dayoweek = dayoweek + 1
+                dayoweek = dayoweek + MonthsOfTheYear.January
             End If
 
             If months.CheckBox_feb.Checked = True Then
-                dayoweek = dayoweek + 2
+                dayoweek = dayoweek + MonthsOfTheYear.February
             End If
 
             If months.CheckBox_mar.Checked = True Then
-                dayoweek = dayoweek + 4
+                dayoweek = dayoweek + MonthsOfTheYear.March
             End If
 
             If months.CheckBox_apr.Checked = True Then
-                dayoweek = dayoweek + 8
+                dayoweek = dayoweek + MonthsOfTheYear.April
             End If
 
             If months.CheckBox_may.Checked = True Then
-                dayoweek = dayoweek + 16
+                dayoweek = dayoweek + MonthsOfTheYear.May
             End If
 
             If months.CheckBox_jun.Checked = True Then
-                dayoweek = dayoweek + 32
+                dayoweek = dayoweek + MonthsOfTheYear.June
             End If
 
             If months.CheckBox_jul.Checked = True Then
-                dayoweek = dayoweek + 64
+                dayoweek = dayoweek + MonthsOfTheYear.July
             End If
 
             If months.CheckBox_aug.Checked = True Then
-                dayoweek = dayoweek + 128
+                dayoweek = dayoweek + MonthsOfTheYear.August
             End If
 
             If months.CheckBox_sep.Checked = True Then
-                dayoweek = dayoweek + 256
+                dayoweek = dayoweek + MonthsOfTheYear.September
             End If
 
             If months.CheckBox_oct.Checked = True Then
-                dayoweek = dayoweek + 512
+                dayoweek = dayoweek + MonthsOfTheYear.October
             End If
 
             If months.CheckBox_nov.Checked = True Then
-                dayoweek = dayoweek + 1024
+                dayoweek = dayoweek + MonthsOfTheYear.November
             End If
 
             If months.CheckBox_dec.Checked = True Then
-                dayoweek = dayoweek + 2048
+                dayoweek = dayoweek + MonthsOfTheYear.December
             End If
         End If
 
