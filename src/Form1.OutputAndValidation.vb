@@ -294,7 +294,7 @@ Partial Public Class Form1
                     Proc.Kill()
                 Catch
                 End Try
-                'kill any zip process
+                'kill any zot process
                 For Each Proc As Process In Process.GetProcessesByName("zot")
                     Try
                         Proc.Kill()
@@ -349,7 +349,7 @@ Partial Public Class Form1
             Proc.Kill()
         Catch
         End Try
-        'kill any zip process
+        'kill any zot process
         For Each Proc As Process In Process.GetProcessesByName("zot")
             Try
                 Proc.Kill()

@@ -409,8 +409,8 @@ Partial Public Class Form1
             ReDim roboXFarray(0 To 9999)
             ReDim roboXDarray(0 To 9999)
 
-            Dim l1 As Integer = -1
-            Dim l2 As Integer = -1
+            Dim D_track As Integer = -1
+            Dim F_track As Integer = -1
 
             'sync the files
 
@@ -438,10 +438,11 @@ Partial Public Class Form1
                         ' j > 0 means an earlier group is still open, so it is flushed before the
                         ' new command replaces sometext.
                         If j > 0 Then
-                            ' ReDim Preserve to l1 trims the array to the entries actually filled.
-                            ' If l1 is still -1, the array becomes empty and adds nothing.
-                            ReDim Preserve roboXDarray(l1)
-                            ReDim Preserve roboXFarray(l2)
+                            ' ReDim Preserve to D_track trims the array to the entries actually
+                            ' filled. If D_track is still -1, the array becomes empty and adds
+                            ' nothing.
+                            ReDim Preserve roboXDarray(D_track)
+                            ReDim Preserve roboXFarray(F_track)
 
                             For arg_index = 0 To roboXDarray.Length - 1
                                 If arg_index = 0 Then
@@ -471,26 +472,26 @@ Partial Public Class Form1
                         sometext = RoboArray(i)
                         ReDim roboXFarray(0 To 9999)
                         ReDim roboXDarray(0 To 9999)
-                        l1 = -1
-                        l2 = -1
+                        D_track = -1
+                        F_track = -1
                     End If
 
                     If RoboArray(i).Contains("/XD ") Then
-                        l1 = l1 + 1
-                        roboXDarray(l1) = RoboArray(i)
+                        D_track = D_track + 1
+                        roboXDarray(D_track) = RoboArray(i)
                     End If
 
                     If RoboArray(i).Contains("/XF ") Then
-                        l2 = l2 + 1
-                        roboXFarray(l2) = RoboArray(i)
+                        F_track = F_track + 1
+                        roboXFarray(F_track) = RoboArray(i)
                     End If
                 Next
 
                 ' A group is only flushed when the next command arrives, so the last group is
                 ' flushed here after the loop.
                 If sometext <> "" Then
-                    ReDim Preserve roboXDarray(l1)
-                    ReDim Preserve roboXFarray(l2)
+                    ReDim Preserve roboXDarray(D_track)
+                    ReDim Preserve roboXFarray(F_track)
 
                     For arg_index = 0 To roboXDarray.Length - 1
                         If arg_index = 0 Then

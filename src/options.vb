@@ -132,15 +132,15 @@ Public Class options
             ' path deletes the old task under this same name before calling here.
             ts.RootFolder.RegisterTaskDefinition(CStr(ListBox1.SelectedItem), td)
 
-            Dim errstring As String = ""
+            Dim task_info As String = ""
             ' The task is read back after registering so the message shows the schedule and next
             ' run time as stored.
-            errstring = errstring + "Task name: " + ts.RootFolder.Tasks.Item(ListBox1.SelectedItem).name + vbCrLf
-            errstring = errstring + "Schedule: " + td.Triggers(0).ToString + vbCrLf
-            errstring = errstring + "Next run time: " + ts.RootFolder.Tasks.Item(ListBox1.SelectedItem).NextRunTime
+            task_info = task_info + "Task name: " + ts.RootFolder.Tasks.Item(ListBox1.SelectedItem).name + vbCrLf
+            task_info = task_info + "Schedule: " + td.Triggers(0).ToString + vbCrLf
+            task_info = task_info + "Next run time: " + ts.RootFolder.Tasks.Item(ListBox1.SelectedItem).NextRunTime
 
             MsgBox("BFS scheduled task updated to Windows Scheduler." + vbCrLf + vbCrLf + _
-                   errstring, vbInformation, "Scheduled Task...")
+                   task_info, vbInformation, "Scheduled Task...")
             ' Both dialogs are disposed on success and on failure, so the next use starts from new
             ' default instances.
             taskconfig.Dispose()
@@ -199,8 +199,8 @@ Public Class options
 
                 Dim ts As New Microsoft.Win32.TaskScheduler.TaskService
                 ' The handler stops quietly when the task is no longer found.
-                Dim td As Microsoft.Win32.TaskScheduler.Task = ts.FindTask(ListBox1.SelectedItem, True)
-                If td Is Nothing Then
+                Dim task As Microsoft.Win32.TaskScheduler.Task = ts.FindTask(ListBox1.SelectedItem, True)
+                If task Is Nothing Then
                     Exit Sub
                 Else
                     ts.RootFolder.DeleteTask(ListBox1.SelectedItem)
@@ -217,11 +217,11 @@ Public Class options
         Else
             editing = True
             Dim ts As New Microsoft.Win32.TaskScheduler.TaskService
-            Dim td As Microsoft.Win32.TaskScheduler.Task = ts.GetTask(ListBox1.SelectedItem)
-            Dim tdd As Microsoft.Win32.TaskScheduler.TaskDefinition = td.Definition()
+            Dim task As Microsoft.Win32.TaskScheduler.Task = ts.GetTask(ListBox1.SelectedItem)
+            Dim td As Microsoft.Win32.TaskScheduler.TaskDefinition = task.Definition()
             ' The task dialog shows a weekly or a monthly schedule, so a task with neither is not
             ' edited here.
-            If tdd.Triggers.Count = 0 OrElse (tdd.Triggers(0).TriggerType <> Microsoft.Win32.TaskScheduler.TaskTriggerType.Weekly And tdd.Triggers(0).TriggerType <> Microsoft.Win32.TaskScheduler.TaskTriggerType.Monthly) Then
+            If td.Triggers.Count = 0 OrElse (td.Triggers(0).TriggerType <> Microsoft.Win32.TaskScheduler.TaskTriggerType.Weekly And td.Triggers(0).TriggerType <> Microsoft.Win32.TaskScheduler.TaskTriggerType.Monthly) Then
                 MsgBox("The BFS task in Windows Scheduler has no weekly or monthly schedule." + vbCrLf + vbCrLf + _
                        "Edit task using windows or delete and re-add the task.", MsgBoxStyle.Exclamation, "Edit cancelled...")
                 Exit Sub
@@ -229,13 +229,13 @@ Public Class options
 
             'get trigger
 
-            If tdd.Triggers(0).TriggerType = Microsoft.Win32.TaskScheduler.TaskTriggerType.Weekly Then
+            If td.Triggers(0).TriggerType = Microsoft.Win32.TaskScheduler.TaskTriggerType.Weekly Then
                 taskconfig.ComboBox2.SelectedItem = "Weekly"
                 taskconfig.TextBox1.Text = ListBox1.SelectedItem
 
                 ' The date and the hour:minute are joined into a string and converted to a Date by
                 ' VB, so seconds are dropped.
-                taskconfig.start_time.Value = tdd.Triggers(0).StartBoundary.Date & " " & tdd.Triggers(0).StartBoundary.TimeOfDay.Hours & ":" & tdd.Triggers(0).StartBoundary.TimeOfDay.Minutes
+                taskconfig.start_time.Value = td.Triggers(0).StartBoundary.Date & " " & td.Triggers(0).StartBoundary.TimeOfDay.Hours & ":" & td.Triggers(0).StartBoundary.TimeOfDay.Minutes
                 ' Every day box is cleared first so only the days found in the trigger text end up
                 ' checked.
                 taskconfig.CheckBox_mon.Checked = False
@@ -246,7 +246,7 @@ Public Class options
                 taskconfig.CheckBox_sat.Checked = False
                 taskconfig.CheckBox_sun.Checked = False
 
-                Dim temptxt As String = tdd.Triggers(0).ToString()
+                Dim temptxt As String = td.Triggers(0).ToString()
                 ' The days are read from the trigger's display text, so this relies on that text
                 ' using three-letter day names.
                 If temptxt.Contains("Mon") Then
@@ -295,13 +295,13 @@ Public Class options
                 taskconfig.GroupBox_monthly.Visible = False
             End If
             ' --------------
-            If tdd.Triggers(0).TriggerType = Microsoft.Win32.TaskScheduler.TaskTriggerType.Monthly Then
+            If td.Triggers(0).TriggerType = Microsoft.Win32.TaskScheduler.TaskTriggerType.Monthly Then
                 taskconfig.ComboBox2.SelectedItem = "Monthly"
                 taskconfig.TextBox1.Text = ListBox1.SelectedItem
 
-                taskconfig.start_time.Value = tdd.Triggers(0).StartBoundary.Date & " " & tdd.Triggers(0).StartBoundary.TimeOfDay.Hours & ":" & tdd.Triggers(0).StartBoundary.TimeOfDay.Minutes
+                taskconfig.start_time.Value = td.Triggers(0).StartBoundary.Date & " " & td.Triggers(0).StartBoundary.TimeOfDay.Hours & ":" & td.Triggers(0).StartBoundary.TimeOfDay.Minutes
 
-                Dim temptxt As String = tdd.Triggers(0).ToString()
+                Dim temptxt As String = td.Triggers(0).ToString()
                 Dim out_day As Integer = 0
                 Dim inx As Integer = 0, inxx As Integer = 0
                 Dim return_text As String
@@ -395,7 +395,7 @@ Public Class options
             '--------------------------
 
             'get the task actions - name of backup job
-            Dim app As String = LCase(td.Definition.Actions(0).ToString)
+            Dim app As String = LCase(task.Definition.Actions(0).ToString)
             Dim inx_buj As Integer = InStr(app, ".buj", CompareMethod.Text)
             ' The edit is refused unless the run command names a .buj job and the program
             ' executable.
@@ -414,8 +414,8 @@ Public Class options
             ' "sync.exe" is 8 characters, so inx_sync + 9 skips the name and the one character
             ' after it. Quotes and ".buj" are then removed. For example `sync.exe "myjob.buj"`
             ' gives "myjob".
-            Dim trimstring As Integer = inx_sync + 9
-            Dim bfsjobtext As String = Mid(app, trimstring)
+            Dim job_start As Integer = inx_sync + 9
+            Dim bfsjobtext As String = Mid(app, job_start)
             bfsjobtext = bfsjobtext.Replace("""", "")
             bfsjobtext = bfsjobtext.Replace(".buj", "")
             bfsjobtext = Trim(bfsjobtext)
@@ -450,8 +450,8 @@ Public Class options
                 ' then fails, the old task is already gone, and its catch also drops the entry
                 ' from ListBox1.
                 Dim ts2 As New Microsoft.Win32.TaskScheduler.TaskService
-                Dim ttt As Microsoft.Win32.TaskScheduler.Task = ts2.FindTask(ListBox1.SelectedItem, True)
-                If ttt Is Nothing Then
+                Dim old_task As Microsoft.Win32.TaskScheduler.Task = ts2.FindTask(ListBox1.SelectedItem, True)
+                If old_task Is Nothing Then
                     Exit Sub
                 Else
                     ts2.RootFolder.DeleteTask(ListBox1.SelectedItem)
